@@ -1,0 +1,9 @@
+Public Enum enumDocAssistencias
+    DocAssNone
+    DocAssFactura
+    DocAssEntrada
+    DocAssCredito
+    DocAssSaida
+    DocAssDebito
+    DocAssTransporte
+End Enum

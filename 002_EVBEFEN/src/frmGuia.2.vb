@@ -1,0 +1,4 @@
+Partial Public Class frmGuia
+    Inherits System.Windows.Forms.Form
+
+End Class
