@@ -230,7 +230,7 @@ Namespace Cyraren.Classes
         ''' A missing key reads as an empty string rather than Nothing; writing adds or replaces
         ''' under the upper-cased key, so "moedasigla" and "MoedaSigla" name the same entry.
         ''' </summary>
-        Public Default Property Propriedade(ByVal Key As String) As Object
+        Public Default Property Item(ByVal Key As String) As Object
             Get
                 If m_Propriedades.ContainsKey(UCase(Key)) Then
                     Return m_Propriedades.Item(UCase(Key))
@@ -347,10 +347,10 @@ Namespace Cyraren.Classes
         End Property
         Public Property MoedaSigla() As String
             Get
-                Return Me.Propriedade("MoedaSigla")
+                Return Me.Item("MoedaSigla")
             End Get
             Set(ByVal Value As String)
-                Me.Propriedade("MoedaSigla") = Value
+                Me.Item("MoedaSigla") = Value
             End Set
         End Property
         Public Property Programacao() As Boolean

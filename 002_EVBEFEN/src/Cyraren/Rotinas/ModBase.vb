@@ -21,7 +21,7 @@ Namespace Cyraren.Rotinas
 
             Dim strMainFile As String
 
-            strMainFile = [Assembly].GetExecutingAssembly.GetModules(0).FullyQualifiedName
+            strMainFile = [Assembly].GetExecutingAssembly.GetModules()(0).FullyQualifiedName
 
             IO.Path.GetFullPath(strMainFile)
 
