@@ -180,6 +180,15 @@ Public Class ClsGetConnection
         End Set
     End Property
 
+    ''' <summary>
+    ''' The terminal's registration code (CODIGO=), checked against the server's PDA table.
+    ''' </summary>
+    Public ReadOnly Property Codigo() As String
+        Get
+            Return Me.m_Codigo
+        End Get
+    End Property
+
 #End Region
 
 #Region "Funcoes Publicas"
