@@ -359,10 +359,10 @@ namespace Renvaren.Controls.CompactChart
             if (IsCategoryAxis || _Computation != AxisComputation.Automatic)
                 return;
 
-            // Automatic steps narrower than MinimumUnitSize pixels are doubled once per call: with
-            // a quotient of -5, a step of 2 is 10 pixels, so it becomes 4. This changes Unit,
+            // Automatic steps narrower than MinimumUnitSize pixels are doubled until they are not:
+            // with a quotient of -5, a step of 2 is 10 pixels, so it becomes 8. This changes Unit,
             // which later ComputeAxis calls compare against.
-            if (Math.Abs(_Quotient * _Unit) < MinimumUnitSize)
+            while (_Quotient != 0 && Math.Abs(_Quotient * _Unit) < MinimumUnitSize)
                 _Unit *= 2;
         }
 
@@ -536,7 +536,7 @@ namespace Renvaren.Controls.CompactChart
             if (from == center)
                 from -= 2;
             if (to == center)
-                from += 2;
+                to += 2;
 
             // One line per step, including both ends: 0..40 with step 5 gives 9. A category axis
             // of 0.5..4.5 gives 5 lines, but CrossBetween moves each label half a step forward and

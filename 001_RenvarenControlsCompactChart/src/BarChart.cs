@@ -65,7 +65,7 @@ namespace Renvaren.Controls.CompactChart
             base.PrepareIndependentSeries(seriesCollection);
             // Without an independent series, the category count is the longest visible series:
             // series of 3 and 5 values give 5 categories.
-            if (IndependentSeries == null)
+            if (IndependentSeries == null || IndependentSeries == Series.Default)
             {
                 DataCount = 0;
                 foreach (Series series in seriesCollection)

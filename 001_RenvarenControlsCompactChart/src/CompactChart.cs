@@ -94,7 +94,7 @@ namespace Renvaren.Controls.CompactChart
         /// <summary>
         /// Determines if we should draw legend
         /// </summary>
-        private bool _showLegend;
+        private bool _showLegend = true;
 
         /// <summary>
         /// SeriesCollection that contains all Series that we want to draw
@@ -273,6 +273,7 @@ namespace Renvaren.Controls.CompactChart
 
 			// render the back buffer inside graphics
 			e.Graphics.DrawImage(_BackBufferImage, 0, 0);
+			base.OnPaint(e);
 		}
 
 		protected internal bool Valid
@@ -328,6 +329,7 @@ namespace Renvaren.Controls.CompactChart
 		{
 			// Dropping the buffer here makes the next OnPaint build one at the new size.
 			ClearBackBuffer();
+			base.OnResize(e);
 		}
         #endregion
         #region Public Properties
@@ -598,6 +600,11 @@ namespace Renvaren.Controls.CompactChart
 
 				return _listManager.Count; 
 			}
+		}
+
+		internal int Position
+		{
+			get { return _listManager == null ? 0 : _listManager.Position; }
 		}
 
 		internal int ColumnCount

@@ -54,7 +54,7 @@ namespace Renvaren.Controls.CompactChart
 
 
             // Points outside the outer circle or inside the hole hit nothing.
-            if (r > _R || r <= _R * _HolePercent / 100)
+            if (r > _R || r <= _R - seriesCount * _deltaR)
                 return "";
 
             // Rings are counted inward: with _R 100 and _deltaR 25, a distance of 80 is ring 0 and
@@ -101,7 +101,7 @@ namespace Renvaren.Controls.CompactChart
             double r = Math.Sqrt(x * x + y * y);
 
 
-            if (r > _R || r <= _R * _HolePercent / 100)
+            if (r > _R || r <= _R - seriesCount * _deltaR)
                 return null;
 
             int row = (int)((_R - r) / _deltaR);
@@ -128,7 +128,7 @@ namespace Renvaren.Controls.CompactChart
             double r = Math.Sqrt(x * x + y * y);
 
 
-            if (r > _R || r <= _R * _HolePercent / 100)
+            if (r > _R || r <= _R - seriesCount * _deltaR)
                 return -1;
 
             int row = (int)((_R - r) / _deltaR);

@@ -81,7 +81,7 @@ namespace Renvaren.Controls.CompactChart
         #region Public Properties
 
         /// <summary>
-        /// Finds the slice under the point and returns its series' text for value 0, or an empty
+        /// Finds the slice under the point and returns its series' text for the current row, or an empty
         /// string when nothing has been drawn, the point is outside the radius, or it lies exactly
         /// on the centre (where Acos would divide by zero).
         /// </summary>
@@ -123,7 +123,7 @@ namespace Renvaren.Controls.CompactChart
                 gamma += _arcs[i];
             }
             i--;
-            return VisibleSeries[i].GetText(0);
+            return VisibleSeries[i].GetText(-1);
         }
 
         /// <summary>
@@ -164,11 +164,11 @@ namespace Renvaren.Controls.CompactChart
         }
 
         /// <summary>
-        /// Always 0, because each series gives the pie only its first value.
+        /// The current row, whose value each series gives the pie.
         /// </summary>
         public override int GetClickIndex(int x, int y)
         {
-            return 0;
+            return Parent.Position;
         }
 
         protected override void PrepareSeries(Series series)

@@ -95,7 +95,7 @@ namespace Renvaren.Controls.CompactChart
         {
             get
             {
-                return _values.Length;
+                return _count;
             }
         }
 
