@@ -107,7 +107,8 @@ Public Class frmMain
         m_Estado = Novo
         Select Case Novo
             Case OperacoesUser.Saida
-                Me.Close()
+                ' Posted, since a form closed inside its own Load breaks Mono's window setup.
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
                 Return
             Case OperacoesUser.Utilizador
                 Me.lblUser.Text = ""
