@@ -22,6 +22,48 @@ Public Class InicioTests
         Return relogio
     End Function
 
+    ''' <summary>
+    ''' On a fresh folder the start writes InstSS.txt with its defaults, finds no server named
+    ''' SERVIDOR and opens frmCfg, where the stand-in is entered as a user would (Gravar, its box,
+    ''' Sair). It then reaches the server, writes CfgPDA.txt and stops at the device licence,
+    ''' which no file gives: its message shows and only settings and exit stay enabled.
+    ''' </summary>
+    <Fact>
+    Public Sub ArranqueNumaPastaNovaParaNaLicenca()
+        Dim pasta As String = NovaPasta()
+        Using bd As New BaseDadosTeste
+            Dim servidor As String = New SqlClient.SqlConnectionStringBuilder(bd.ConnectionString).DataSource
+            Dim caixas As New List(Of String)
+            Dim gravou As Boolean = False
+            Dim relogio As Timer = Fechar(Function(f)
+                                              If Not TypeOf f Is frmCfg Then
+                                                  caixas.Add(f.Text)
+                                                  Return True
+                                              End If
+                                              Dim cfg As frmCfg = DirectCast(f, frmCfg)
+                                              If gravou Then Return caixas.Count > 0
+                                              Assert.Equal("SERVIDOR", cfg.TxtServer.Text)
+                                              cfg.TxtServer.Text = servidor
+                                              gravou = True
+                                              cfg.BeginInvoke(New MethodInvoker(AddressOf cfg.btGrava.PerformClick))
+                                              Return False
+                                          End Function)
+            Dim principal As New frmMain
+            principal.PathInstall = pasta
+            principal.Show()
+            relogio.Stop()
+
+            Assert.True(gravou)
+            Assert.Equal(1, caixas.Count)
+            Assert.Contains("SERVER=" & servidor, IO.File.ReadAllText(IO.Path.Combine(pasta, "InstSS.txt")))
+            Assert.Contains("ARMAZEM=01", IO.File.ReadAllText(IO.Path.Combine(pasta, "CfgPDA.txt")))
+            Assert.Equal("Ficheiro não existe ou caminho inválido", principal.lblEstado.Text)
+            Assert.False(principal.MenuProduto.Enabled Or principal.MenuCompra.Enabled Or principal.MenuDefault.Enabled Or principal.MenuUser.Enabled)
+            Assert.True(principal.MenuCfg.Enabled And principal.MenuSair.Enabled)
+            principal.Close()
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SairNaEscolhaDaEmpresaTerminaOPrograma()
         Dim pasta As String = NovaPasta()
