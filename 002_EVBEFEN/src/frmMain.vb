@@ -74,13 +74,13 @@ Public Class frmMain
 
         Dim licPDA As New Cyraren.Avancadas.ValidarLicencaPDA(PathInstall, m_App.FileLicenca)
         If Not licPDA.LicencaValida() Then
-            Me.Parar(licPDA.Mensagem)
+            Me.Parar("Licença " & m_App.FileLicenca & ": " & licPDA.Mensagem)
             Return
         End If
         m_Lic = New clsComandoInv(Variaveis.sConnectionDados)
         ' An expired licence can still open as valid, with AppFechada set.
         If Not m_Lic.AberturaLicenca() OrElse m_Lic.AppFechada Then
-            Me.Parar(If(m_Lic.ErroNumero > 0, m_Lic.MensagemErro(), m_Lic.Mensagem))
+            Me.Parar("Licença: " & If(m_Lic.ErroNumero > 0, m_Lic.MensagemErro(), m_Lic.Mensagem))
             Return
         End If
         If Not m_Lic.ControlaPDA(m_App.Chave, m_App.ID) Then

@@ -57,7 +57,7 @@ Public Class InicioTests
             Assert.Equal(1, caixas.Count)
             Assert.Contains("SERVER=" & servidor, IO.File.ReadAllText(IO.Path.Combine(pasta, "InstSS.txt")))
             Assert.Contains("ARMAZEM=01", IO.File.ReadAllText(IO.Path.Combine(pasta, "CfgPDA.txt")))
-            Assert.Equal("Ficheiro não existe ou caminho inválido", principal.lblEstado.Text)
+            Assert.Equal("Licença licenca.xml: Ficheiro não existe ou caminho inválido", principal.lblEstado.Text)
             Assert.False(principal.MenuProduto.Enabled Or principal.MenuCompra.Enabled Or principal.MenuDefault.Enabled Or principal.MenuUser.Enabled)
             Assert.True(principal.MenuCfg.Enabled And principal.MenuSair.Enabled)
             principal.Close()
