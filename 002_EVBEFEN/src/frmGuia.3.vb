@@ -453,7 +453,9 @@ trataErro:
     ''' </summary>
     Private Sub InicioRecolhaProdutos()
         Me.lblCarga.Text = "Cliente: " & Me.EcrEntidade.Text
-        Me.myDoc.Ficha.Preencher(Me.EdtNome.Text, Me.EdtMora.Text, Me.EdtLoca.Text, Me.EdtCPostal.Text, Me.EdtNif.Text)
+        Dim oFicha As clsGuia.ssEntidadeGuia = Me.myDoc.Ficha
+        oFicha.Preencher(Me.EdtNome.Text, Me.EdtMora.Text, Me.EdtLoca.Text, Me.EdtCPostal.Text, Me.EdtNif.Text)
+        Me.myDoc.Ficha = oFicha
         Me.EcrProduto.Text = ""
         Me.Painel02.Visible = True
         Me.Painel01.Visible = False

@@ -1,4 +1,0 @@
-Partial Public Class frmGuia
-    Inherits System.Windows.Forms.Form
-
-End Class
