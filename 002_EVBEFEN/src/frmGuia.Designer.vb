@@ -440,24 +440,24 @@ Partial Class frmGuia
         Me.EcrQt.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
         Me.EcrQt.Location = New System.Drawing.Point(70, 129)
         Me.EcrQt.Name = "EcrQt"
-        Me.EcrQt.Size = New System.Drawing.Size(50, 19)
+        Me.EcrQt.Size = New System.Drawing.Size(46, 19)
         Me.EcrQt.TabIndex = 2
         Me.EcrQt.Text = ""
         '
         'LblInfoQt
         '
         Me.LblInfoQt.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
-        Me.LblInfoQt.Location = New System.Drawing.Point(122, 130)
+        Me.LblInfoQt.Location = New System.Drawing.Point(118, 130)
         Me.LblInfoQt.Name = "LblInfoQt"
-        Me.LblInfoQt.Size = New System.Drawing.Size(32, 18)
+        Me.LblInfoQt.Size = New System.Drawing.Size(28, 18)
         Me.LblInfoQt.Text = "P.A."
         '
         'EcrPA
         '
         Me.EcrPA.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
-        Me.EcrPA.Location = New System.Drawing.Point(156, 129)
+        Me.EcrPA.Location = New System.Drawing.Point(146, 129)
         Me.EcrPA.Name = "EcrPA"
-        Me.EcrPA.Size = New System.Drawing.Size(46, 19)
+        Me.EcrPA.Size = New System.Drawing.Size(56, 19)
         Me.EcrPA.TabIndex = 3
         Me.EcrPA.Text = ""
         '
@@ -1013,6 +1013,8 @@ Partial Class frmGuia
         Me.GridCarga.Name = "GridCarga"
         Me.GridCarga.Size = New System.Drawing.Size(216, 124)
         Me.GridCarga.TabIndex = 0
+        Me.GridCarga.CaptionVisible = False
+        Me.GridCarga.ReadOnly = True
         Me.GridCarga.TableStyles.Add(Me.dados)
         '
         'dados
