@@ -667,7 +667,7 @@ ErrorHandler:
     ''' Same navigation pattern for the customer card: EcrEntidade, Nome, Mora, Loca, CPostal, Nif,
     ''' EcrOk. Escape goes to EcrCancel.
     ''' </summary>
-    Private Sub EdtNome_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles EdtNome.KeyDown
+    Private Sub EdtNome_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles EdtNome.KeyDown, EdtMora.KeyDown, EdtLoca.KeyDown, EdtCPostal.KeyDown, EdtNif.KeyDown
         On Error GoTo ErrorHandler
         Dim ObjKeyUP As TextBox = Nothing
         Dim ObjKeyDOWN As TextBox = Nothing
