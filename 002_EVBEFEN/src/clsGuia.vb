@@ -1113,6 +1113,7 @@ Public Class clsGuia
                 ' This is the last step inside the transaction, so a registration failure also
                 ' undoes the header, lines and info rows.
                 st = m_ListaPedidos.RegistarPedidos(True, m_Ficha.ID, Dt)
+                If Not st Then m_Message = m_ListaPedidos.Mensagem
             End If
         End If
         If st = True Then
