@@ -579,6 +579,8 @@ Partial Class frmGuia
         Me.Tab01.Controls.Add(Me.Pag01)
         Me.Tab01.Controls.Add(Me.Pag02)
         Me.Tab01.Controls.Add(Me.Pag03)
+        Me.Tab01.ItemSize = New System.Drawing.Size(72, 18)
+        Me.Tab01.SizeMode = System.Windows.Forms.TabSizeMode.Fixed
         Me.Tab01.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
         Me.Tab01.Location = New System.Drawing.Point(0, 25)
         Me.Tab01.Name = "Tab01"
