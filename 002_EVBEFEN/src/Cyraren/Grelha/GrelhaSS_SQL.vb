@@ -55,8 +55,8 @@ Public Class GrelhaSS_SQL
         'Montar os nomes de ficheiros
         Dim BasePath As String  'pasta local onde residem os ficheiros
         ' The folder comes from the running assembly's CodeBase, so the files sit beside the
-        ' executable.
-        BasePath = System.IO.Path.GetDirectoryName(System.Reflection.[Assembly].GetExecutingAssembly.GetName.CodeBase)
+        ' executable. On the desktop CodeBase is a file: URI, hence LocalPath.
+        BasePath = System.IO.Path.GetDirectoryName(New Uri(System.Reflection.[Assembly].GetExecutingAssembly.GetName.CodeBase).LocalPath)
         m_FileXML = BasePath & "\Z" & CodFile & ".xml"
         m_FileTXT = BasePath & "\" & CodFile & ".txt"
         m_Factor = Factor
