@@ -10,6 +10,7 @@ Partial Class frmMain
     Friend WithEvents MenuOpcoes As System.Windows.Forms.MenuItem
     Friend WithEvents MenuProduto As System.Windows.Forms.MenuItem
     Friend WithEvents MenuCompra As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuGuia As System.Windows.Forms.MenuItem
     Friend WithEvents MenuSep As System.Windows.Forms.MenuItem
     Friend WithEvents MenuDefault As System.Windows.Forms.MenuItem
     Friend WithEvents MenuCfg As System.Windows.Forms.MenuItem
@@ -25,6 +26,7 @@ Partial Class frmMain
         Me.MenuOpcoes = New System.Windows.Forms.MenuItem
         Me.MenuProduto = New System.Windows.Forms.MenuItem
         Me.MenuCompra = New System.Windows.Forms.MenuItem
+        Me.MenuGuia = New System.Windows.Forms.MenuItem
         Me.MenuSep = New System.Windows.Forms.MenuItem
         Me.MenuDefault = New System.Windows.Forms.MenuItem
         Me.MenuCfg = New System.Windows.Forms.MenuItem
@@ -48,6 +50,7 @@ Partial Class frmMain
         '
         Me.MenuOpcoes.MenuItems.Add(Me.MenuProduto)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuCompra)
+        Me.MenuOpcoes.MenuItems.Add(Me.MenuGuia)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuSep)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuDefault)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuCfg)
@@ -58,6 +61,8 @@ Partial Class frmMain
         Me.MenuProduto.Text = "Produtos"
         Me.MenuCompra.Enabled = False
         Me.MenuCompra.Text = "Registo de Compra"
+        Me.MenuGuia.Enabled = False
+        Me.MenuGuia.Text = "Guias e Pedidos"
         Me.MenuSep.Text = "-"
         Me.MenuDefault.Enabled = False
         Me.MenuDefault.Text = "Valores por defeito"

@@ -127,6 +127,7 @@ Public Class frmMain
         Dim bMenu As Boolean = (Novo = OperacoesUser.Menu)
         Me.MenuProduto.Enabled = bMenu AndAlso m_User.StatusProp(PermissoesUser.auserPROD_FICHA)
         Me.MenuCompra.Enabled = bMenu AndAlso m_Lic.DocPDA
+        Me.MenuGuia.Enabled = bMenu AndAlso m_Lic.DocPDA
         Me.MenuDefault.Enabled = bMenu AndAlso m_User.StatusProp(PermissoesUser.auserGERAL_CONF)
         Me.MenuUser.Enabled = bMenu AndAlso m_User.StatusProp(PermissoesUser.auserGERAL_MUDAUSER)
     End Sub
@@ -167,6 +168,11 @@ Public Class frmMain
 
     Private Sub MenuCompra_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuCompra.Click
         Dim f As New frmCompra(Variaveis.sConnectionDados, m_App, m_User)
+        f.ShowDialog()
+    End Sub
+
+    Private Sub MenuGuia_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuGuia.Click
+        Dim f As New frmGuia(Variaveis.sConnectionDados, m_App, m_User, m_Lic.Assistencia)
         f.ShowDialog()
     End Sub
 
