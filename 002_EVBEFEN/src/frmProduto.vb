@@ -566,10 +566,10 @@ Exit_Function:
 
         Try
             Sql = "UPDATE Produto SET  " _
-                & " PvpProduto = " & ConverteNumeroSQL(Me.EcrPvp.Text) _
-                & ", Pvp1Produto = " & ConverteNumeroSQL(Me.EcrPvp1.Text) _
-                & ", Pvp2Produto = " & ConverteNumeroSQL(Me.EcrPvp2.Text) _
-                & ", Pvp3Produto = " & ConverteNumeroSQL(Me.EcrPvp3.Text) _
+                & " PvpProduto = " & ConverteNumeroSQL(ValSQL(Me.EcrPvp.Text)) _
+                & ", Pvp1Produto = " & ConverteNumeroSQL(ValSQL(Me.EcrPvp1.Text)) _
+                & ", Pvp2Produto = " & ConverteNumeroSQL(ValSQL(Me.EcrPvp2.Text)) _
+                & ", Pvp3Produto = " & ConverteNumeroSQL(ValSQL(Me.EcrPvp3.Text)) _
                 & ", PVPIVAInc = " & IIf(Me.chkIva.Checked, 1, 0).ToString _
                 & ", PVPIVAInc1 = " & IIf(Me.chkIva1.Checked, 1, 0).ToString _
                 & ", PVPIVAInc2 = " & IIf(Me.chkIva2.Checked, 1, 0).ToString _
