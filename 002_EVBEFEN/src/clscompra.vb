@@ -485,7 +485,7 @@ Public Class clsCompra
         If m_Produto.JaRegistado Then
             mSQLstr = "UPDATE PdaOpDetail SET QtLinOP = " & ConverteNumeroSQL(m_Produto.QtTotal.ToString) & " WHERE IdProduto = " & m_Produto.ID & " AND IdOp = " & m_PedidoID
         Else
-            mSQLstr = "INSERT INTO PdaOpDetail ( IdOp, NumLinOp, IdProduto, QtLinOP, Registo, ControloUser, ControloData )" & _
+            mSQLstr = "INSERT INTO PdaOpDetail ( IdOp, NumLinOp, IdProduto, QtLinOP, ControloUser, Registo, ControloData )" & _
                 "VALUES ( " & m_PedidoID & ", " & m_Linhas + 1 & ", " & m_Produto.ID & ", " & _
                 ConverteNumeroSQL(m_Produto.QtTotal.ToString) & ", " & _
                 CVTextoSQL(m_User) & ", CONVERT(nvarchar(10),GetDate(),120) , CONVERT(nvarchar(10),GetDate(),120)  )"

@@ -93,8 +93,8 @@ Public Class CompraTests
             Assert.Single(master)
             Dim id As String = master(0).Split("|"c)(0)
             Assert.Equal(id & "|1001|0|1|2|5|2|ANA|10000000000000000000", master(0))
-            Assert.Equal(New String() {id & "|1|7|6.000", id & "|2|8|5.000"},
-                         Linhas(a, "SELECT IdOp, NumLinOp, IdProduto, QtLinOP FROM PdaOpDetail ORDER BY NumLinOp").ToArray())
+            Assert.Equal(New String() {id & "|1|7|6.000|ANA", id & "|2|8|5.000|ANA"},
+                         Linhas(a, "SELECT IdOp, NumLinOp, IdProduto, QtLinOP, ControloUser FROM PdaOpDetail ORDER BY NumLinOp").ToArray())
             Assert.Equal(New String() {"DOC|GF", "DOCID|1000", "OBS|Entregue", "REF|REF-1"},
                          Linhas(a, "SELECT KeyOp, ValueOp FROM PdaOpInfo WHERE IdOp = " & id & " ORDER BY KeyOp").ToArray())
         End Using
