@@ -237,8 +237,8 @@ Public Class ClsExport
             Status = False
             Me.m_Message = "Sem inventário associado."
         Else
-            ' The id is read as text and then converted, so a non-numeric value throws here.
-            IdInv = CInt(data.GetString(data.GetOrdinal("IdInv")))
+            ' The id is read as its stored value and converted to Integer.
+            IdInv = CInt(data.GetValue(data.GetOrdinal("IdInv")))
         End If
 
         data.Close()
@@ -351,13 +351,13 @@ Public Class ClsExport
 
                         ' The detail's IdInv column serves as the line id: it is stored in
                         ' IdLinPDA and selects the row to flag as exported.
-                        IdLinha = CInt("" + data.GetString(data.GetOrdinal("IdInv")))
-                        IdArm = CInt("" + data.GetString(data.GetOrdinal("IdArmInv")))
-                        IdProduto = CInt("" + data.GetString(data.GetOrdinal("IdProduto")))
+                        IdLinha = CInt(data.GetValue(data.GetOrdinal("IdInv")))
+                        IdArm = CInt(data.GetValue(data.GetOrdinal("IdArmInv")))
+                        IdProduto = CInt(data.GetValue(data.GetOrdinal("IdProduto")))
 
                         Ref = "" + data.GetString(data.GetOrdinal("RefInv"))
                         Local = "" + data.GetString(data.GetOrdinal("LocalInv"))
-                        Qt = CDec("" + data.GetString(data.GetOrdinal("QtInv")))
+                        Qt = CDec(data.GetValue(data.GetOrdinal("QtInv")))
 
 
                         RaiseEvent OnExecute(Ref, iLinha)

@@ -215,14 +215,14 @@ Public Class ClsPassar
             ' And is not short-circuiting, so Dr.Read is still called once more after InsOk turns
             ' False, before the loop ends.
             While Dr.Read And InsOk
-                IdProduto = "" & Dr.GetString(Dr.GetOrdinal("IdProduto"))
+                IdProduto = "" & Dr.GetValue(Dr.GetOrdinal("IdProduto"))
                 RefProduto = "" & Dr.GetString(Dr.GetOrdinal("RefProduto"))
                 DescProduto = "" & Dr.GetString(Dr.GetOrdinal("DescProduto"))
                 CodBarraProduto = "" & Dr.GetString(Dr.GetOrdinal("CodBarraProduto"))
-                Pvp(0) = "" & Dr.GetString(Dr.GetOrdinal("PvpProduto"))
-                Pvp(1) = "" & Dr.GetString(Dr.GetOrdinal("Pvp1Produto"))
-                Pvp(2) = "" & Dr.GetString(Dr.GetOrdinal("Pvp2Produto"))
-                Pvp(3) = "" & Dr.GetString(Dr.GetOrdinal("Pvp3Produto"))
+                Pvp(0) = "" & Dr.GetValue(Dr.GetOrdinal("PvpProduto"))
+                Pvp(1) = "" & Dr.GetValue(Dr.GetOrdinal("Pvp1Produto"))
+                Pvp(2) = "" & Dr.GetValue(Dr.GetOrdinal("Pvp2Produto"))
+                Pvp(3) = "" & Dr.GetValue(Dr.GetOrdinal("Pvp3Produto"))
                 Sql = " INSERT INTO Produto (IdProduto, RefProduto, DescProduto, CodBarraProduto, PvpProduto, " &
                       "Pvp1Produto, Pvp2Produto, Pvp3Produto, NewProduto )  " &
                       "Values ( " & IdProduto & ", " & ModBase.CVTextoSQL(RefProduto) & ", " _
@@ -398,9 +398,9 @@ Tentar:
                     If InsOk Then
                         With CmmCe
                             Try
-                                ' Values arrive as strings and are converted with CInt and CDec.
+                                ' Values are turned into text and converted with CInt and CDec.
                                 ' These use the device's current culture for number formats.
-                                .Parameters(0).Value = CInt("" & Dr.GetString(Dr.GetOrdinal("IdProduto")))
+                                .Parameters(0).Value = CInt("" & Dr.GetValue(Dr.GetOrdinal("IdProduto")))
                             Catch ex As SqlException
                                 Ok = True
                                 Exit Do
@@ -425,25 +425,25 @@ Tentar:
                                 Exit Do
                             End Try
                             Try
-                                .Parameters(4).Value = CDec("" & Dr.GetString(Dr.GetOrdinal("PvpProduto")))
+                                .Parameters(4).Value = CDec("" & Dr.GetValue(Dr.GetOrdinal("PvpProduto")))
                             Catch ex As SqlException
                                 Ok = True
                                 Exit Do
                             End Try
                             Try
-                                .Parameters(5).Value = CDec("" & Dr.GetString(Dr.GetOrdinal("Pvp1Produto")))
+                                .Parameters(5).Value = CDec("" & Dr.GetValue(Dr.GetOrdinal("Pvp1Produto")))
                             Catch ex As SqlException
                                 Ok = True
                                 Exit Do
                             End Try
                             Try
-                                .Parameters(6).Value = CDec("" & Dr.GetString(Dr.GetOrdinal("Pvp2Produto")))
+                                .Parameters(6).Value = CDec("" & Dr.GetValue(Dr.GetOrdinal("Pvp2Produto")))
                             Catch ex As SqlException
                                 Ok = True
                                 Exit Do
                             End Try
                             Try
-                                .Parameters(7).Value = CDec("" & Dr.GetString(Dr.GetOrdinal("Pvp3Produto")))
+                                .Parameters(7).Value = CDec("" & Dr.GetValue(Dr.GetOrdinal("Pvp3Produto")))
                             Catch ex As SqlException
                                 Ok = True
                                 Exit Do

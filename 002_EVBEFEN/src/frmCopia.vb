@@ -323,10 +323,10 @@ Openit:
                 Barra.Refresh()
             End If
 
-            ' Each column is read with GetString behind an empty-string prefix. The Id text is
-            ' assigned to the Integer iCod and goes into the INSERT as a bare number, while the
-            ' text columns go through CVTextoSQL.
-            iCod = "" & sdtReader.GetString((sdtReader.GetOrdinal("IdArmazem")))
+            ' Each column is read behind an empty-string prefix (the Id with GetValue, being a
+            ' number). The Id text is assigned to the Integer iCod and goes into the INSERT as a
+            ' bare number, while the text columns go through CVTextoSQL.
+            iCod = "" & sdtReader.GetValue((sdtReader.GetOrdinal("IdArmazem")))
             sCod = "" & sdtReader.GetString((sdtReader.GetOrdinal("CodArmazem")))
             sDesc = "" & sdtReader.GetString((sdtReader.GetOrdinal("DescArmazem")))
 
@@ -457,7 +457,7 @@ Openit:
                 Barra.Refresh()
             End If
 
-            iCod = "" & sdtReader.GetString((sdtReader.GetOrdinal("Idusr")))
+            iCod = "" & sdtReader.GetValue((sdtReader.GetOrdinal("Idusr")))
             sCod = "" & sdtReader.GetString((sdtReader.GetOrdinal("CodUsr")))
             sDesc = "" & sdtReader.GetString((sdtReader.GetOrdinal("NomeUsr")))
             sCtrl = "" & sdtReader.GetString((sdtReader.GetOrdinal("Controlo")))
@@ -553,7 +553,7 @@ Openit:
 
             Barra.Value += 1
 
-            iCod = "" & sdtReader.GetString(sdtReader.GetOrdinal("IdInv"))
+            iCod = "" & sdtReader.GetValue(sdtReader.GetOrdinal("IdInv"))
             sCod = "" & sdtReader.GetString(sdtReader.GetOrdinal("CodInv"))
             sDesc = "" & sdtReader.GetString(sdtReader.GetOrdinal("DescInv"))
 

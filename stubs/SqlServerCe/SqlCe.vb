@@ -182,6 +182,10 @@ Namespace System.Data.SqlServerCe
             Return DirectCast(m_Res.Linhas(m_Linha)(ordinal), String)
         End Function
 
+        Public Function GetValue(ByVal ordinal As Integer) As Object
+            Return m_Res.Linhas(m_Linha)(ordinal)
+        End Function
+
         Public Sub Close()
         End Sub
 
