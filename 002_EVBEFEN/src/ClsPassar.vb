@@ -113,15 +113,15 @@ Public Class ClsPassar
     ''' reference itself. The first failed slice stops the rest.
     ''' </summary>
     Public Function PassarProdutos(ByVal RefInf As String, ByVal RefMax As String) As Boolean
-        Dim Ok As Boolean
+        Dim Ok As Boolean = True
         Dim j As Integer
         Dim i As Integer
         ' There are 21 slots, and at most 14 are used: RefInf, twelve boundaries and RefMax.
         Dim Grupos(20) As String
         Grupos(0) = RefInf
         i = 0
-        ' Boundaries are added whatever RefInf is. A slice whose lower bound sorts above its upper
-        ' bound therefore selects no rows.
+        ' Boundaries are added whatever RefInf is; slices that end at or below RefInf are skipped
+        ' and the one that holds RefInf starts at it.
         If RefMax > "1" Then i += 1 : Grupos(i) = "1"
         If RefMax > "2" Then i += 1 : Grupos(i) = "2"
         If RefMax > "3" Then i += 1 : Grupos(i) = "3"
@@ -138,7 +138,7 @@ Public Class ClsPassar
         ' slices from (0,1) to (C,D), and then the pass (D,D).
         i += 1 : Grupos(i) = RefMax
         For j = 0 To i - 1
-            Ok = PassarGrupoProdutos(Grupos(j), Grupos(j + 1))
+            If Grupos(j + 1) > RefInf Then Ok = PassarGrupoProdutos(If(Grupos(j) > RefInf, Grupos(j), RefInf), Grupos(j + 1))
             If Ok = False Then Exit For
         Next
         ' Equal bounds make PassarGrupoProdutos query RefProduto = RefInf. This picks up the row

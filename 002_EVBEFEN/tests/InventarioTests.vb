@@ -141,6 +141,7 @@ Public Class InventarioTests
                 Arrancar(f)
                 Assert.True(f.PanelFiltro.Visible)
                 f.RefInv.Text = "INV1"
+                f.RefInf.Text = "2"
                 f.btOk.PerformClick()
             End Using
 
@@ -148,7 +149,7 @@ Public Class InventarioTests
             Assert.Equal({"1|01|Loja", "2|02|Cave"}, LerLocal("SELECT IdArmazem, CodArmazem, DescArmazem FROM Armazem ORDER BY IdArmazem"))
             Assert.Equal({"7|ANA|Ana|N1|pw|c"}, LerLocal("SELECT IdUsr, CodUsr, NomeUsr, NivelUsr, PwdUsr, CtrlUsr FROM Users"))
             Assert.Equal({"5|INV1|Anual"}, LerLocal("SELECT IdInv, CodInv, DescInv FROM InvMaster"))
-            Assert.Equal({"10|100|1.5|0", "11|HX2|2.25|0", "12|Mola|3|0", "13|zzzz|4|0"},
+            Assert.Equal({"11|HX2|2.25|0", "12|Mola|3|0", "13|zzzz|4|0"},
                          LerLocal("SELECT IdProduto, RefProduto, PvpProduto, NewProduto FROM Produto ORDER BY IdProduto"))
             Assert.Equal({"1|Loja Teste|500100200|S-1"}, LerLocal("SELECT * FROM Config"))
             Assert.Equal(0, Local("UPDATE InvDetail SET ExportInv = ExportInv"))
