@@ -11,6 +11,8 @@ Partial Class frmMain
     Friend WithEvents MenuProduto As System.Windows.Forms.MenuItem
     Friend WithEvents MenuCompra As System.Windows.Forms.MenuItem
     Friend WithEvents MenuGuia As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuCopia As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuExport As System.Windows.Forms.MenuItem
     Friend WithEvents MenuSep As System.Windows.Forms.MenuItem
     Friend WithEvents MenuDefault As System.Windows.Forms.MenuItem
     Friend WithEvents MenuCfg As System.Windows.Forms.MenuItem
@@ -27,6 +29,8 @@ Partial Class frmMain
         Me.MenuProduto = New System.Windows.Forms.MenuItem
         Me.MenuCompra = New System.Windows.Forms.MenuItem
         Me.MenuGuia = New System.Windows.Forms.MenuItem
+        Me.MenuCopia = New System.Windows.Forms.MenuItem
+        Me.MenuExport = New System.Windows.Forms.MenuItem
         Me.MenuSep = New System.Windows.Forms.MenuItem
         Me.MenuDefault = New System.Windows.Forms.MenuItem
         Me.MenuCfg = New System.Windows.Forms.MenuItem
@@ -51,6 +55,8 @@ Partial Class frmMain
         Me.MenuOpcoes.MenuItems.Add(Me.MenuProduto)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuCompra)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuGuia)
+        Me.MenuOpcoes.MenuItems.Add(Me.MenuCopia)
+        Me.MenuOpcoes.MenuItems.Add(Me.MenuExport)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuSep)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuDefault)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuCfg)
@@ -63,6 +69,10 @@ Partial Class frmMain
         Me.MenuCompra.Text = "Registo de Compra"
         Me.MenuGuia.Enabled = False
         Me.MenuGuia.Text = "Guias e Pedidos"
+        Me.MenuCopia.Enabled = False
+        Me.MenuCopia.Text = "Preparar Inventário"
+        Me.MenuExport.Enabled = False
+        Me.MenuExport.Text = "Exportar Inventário"
         Me.MenuSep.Text = "-"
         Me.MenuDefault.Enabled = False
         Me.MenuDefault.Text = "Valores por defeito"

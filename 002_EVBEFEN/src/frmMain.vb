@@ -128,6 +128,8 @@ Public Class frmMain
         Me.MenuProduto.Enabled = bMenu AndAlso m_User.StatusProp(PermissoesUser.auserPROD_FICHA)
         Me.MenuCompra.Enabled = bMenu AndAlso m_Lic.DocPDA
         Me.MenuGuia.Enabled = bMenu AndAlso m_Lic.DocPDA
+        Me.MenuCopia.Enabled = bMenu AndAlso m_Lic.InvPDA AndAlso m_User.StatusProp(PermissoesUser.auserINV_Acesso)
+        Me.MenuExport.Enabled = bMenu AndAlso m_Lic.InvPDA AndAlso m_User.StatusProp(PermissoesUser.auserINV_Recolha)
         Me.MenuDefault.Enabled = bMenu AndAlso m_User.StatusProp(PermissoesUser.auserGERAL_CONF)
         Me.MenuUser.Enabled = bMenu AndAlso m_User.StatusProp(PermissoesUser.auserGERAL_MUDAUSER)
     End Sub
@@ -173,6 +175,16 @@ Public Class frmMain
 
     Private Sub MenuGuia_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuGuia.Click
         Dim f As New frmGuia(Variaveis.sConnectionDados, m_App, m_User, m_Lic.Assistencia)
+        f.ShowDialog()
+    End Sub
+
+    Private Sub MenuCopia_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuCopia.Click
+        Dim f As New frmCopia(Variaveis.sConnectionDados, m_Lic)
+        f.ShowDialog()
+    End Sub
+
+    Private Sub MenuExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuExport.Click
+        Dim f As New FrmExport(Variaveis.sConnectionDados, m_App)
         f.ShowDialog()
     End Sub
 
