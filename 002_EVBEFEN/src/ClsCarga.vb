@@ -138,7 +138,7 @@ Public Class ClsCarga
 
     ''' <summary>
     ''' Reverse of InserirNS: deletes the serial and lowers QtCarga by one in a single transaction.
-    ''' It fails with a message when the product has no such serial.
+    ''' It fails with a message when the line has no such serial.
     ''' </summary>
     Public Function RemoverNS(ByVal ProdId As Integer, ByVal LinID As Integer, ByVal NS As String) As Boolean
         Dim comm As SqlClient.SqlCommand
@@ -158,11 +158,10 @@ Public Class ClsCarga
             comm = m_oConn.CreateCommand
             comm.Parameters.Add(New SqlClient.SqlParameter("@NS", NS))
 
-            ' Existence is checked on product and serial only, while the delete below also
-            ' requires the line.
             strSQL = "UPDATE " & NomeTabela("EncNS") & _
                 " SET NS = NS " & _
                 " WHERE Idproduto =  " & m_produtoID.ToString & _
+                    " AND IdLinhaDoc = " & m_LinhaID.ToString & _
                     " AND NS = @NS"
 
             With comm
