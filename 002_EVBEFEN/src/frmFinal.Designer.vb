@@ -88,7 +88,7 @@ Partial Class frmFinal
         '
         Me.EcrMorada.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
         Me.EcrMorada.Location = New System.Drawing.Point(76, 42)
-        Me.EcrMorada.MaxLength = 50
+        Me.EcrMorada.MaxLength = 100
         Me.EcrMorada.Name = "EcrMorada"
         Me.EcrMorada.Size = New System.Drawing.Size(155, 19)
         Me.EcrMorada.TabIndex = 1
@@ -122,7 +122,7 @@ Partial Class frmFinal
         '
         Me.EcrCPostal.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
         Me.EcrCPostal.Location = New System.Drawing.Point(76, 86)
-        Me.EcrCPostal.MaxLength = 50
+        Me.EcrCPostal.MaxLength = 20
         Me.EcrCPostal.Name = "EcrCPostal"
         Me.EcrCPostal.Size = New System.Drawing.Size(155, 19)
         Me.EcrCPostal.TabIndex = 3
@@ -156,7 +156,7 @@ Partial Class frmFinal
         '
         Me.EcrNotas.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
         Me.EcrNotas.Location = New System.Drawing.Point(76, 130)
-        Me.EcrNotas.MaxLength = 50
+        Me.EcrNotas.MaxLength = 250
         Me.EcrNotas.Name = "EcrNotas"
         Me.EcrNotas.Size = New System.Drawing.Size(155, 19)
         Me.EcrNotas.TabIndex = 5

@@ -53,8 +53,10 @@ Partial Class frmSelCmp
         'GridDoc
         '
         Me.GridDoc.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.GridDoc.CaptionVisible = False
         Me.GridDoc.Location = New System.Drawing.Point(3, 37)
         Me.GridDoc.Name = "GridDoc"
+        Me.GridDoc.ReadOnly = True
         Me.GridDoc.Size = New System.Drawing.Size(232, 116)
         Me.GridDoc.TabIndex = 0
         Me.GridDoc.TableStyles.Add(Me.dados)

@@ -63,8 +63,10 @@ Partial Class frmSelEnc
         'GridEnc
         '
         Me.GridEnc.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.GridEnc.CaptionVisible = False
         Me.GridEnc.Location = New System.Drawing.Point(3, 37)
         Me.GridEnc.Name = "GridEnc"
+        Me.GridEnc.ReadOnly = True
         Me.GridEnc.Size = New System.Drawing.Size(232, 96)
         Me.GridEnc.TabIndex = 0
         Me.GridEnc.TableStyles.Add(Me.dados)
@@ -80,21 +82,21 @@ Partial Class frmSelEnc
         '
         Me.DataGridTextBoxColumn1.HeaderText = "Encomenda"
         Me.DataGridTextBoxColumn1.MappingName = "C1"
-        Me.DataGridTextBoxColumn1.Width = 100
+        Me.DataGridTextBoxColumn1.Width = 84
         '
         'DataGridTextBoxColumn2
         '
         Me.DataGridTextBoxColumn2.Format = "#,##0.00"
         Me.DataGridTextBoxColumn2.HeaderText = "Enc."
         Me.DataGridTextBoxColumn2.MappingName = "C2"
-        Me.DataGridTextBoxColumn2.Width = 50
+        Me.DataGridTextBoxColumn2.Width = 48
         '
         'DataGridTextBoxColumn3
         '
         Me.DataGridTextBoxColumn3.Format = "#,##0.00"
         Me.DataGridTextBoxColumn3.HeaderText = "Carga"
         Me.DataGridTextBoxColumn3.MappingName = "C3"
-        Me.DataGridTextBoxColumn3.Width = 50
+        Me.DataGridTextBoxColumn3.Width = 48
         '
         'btQt
         '

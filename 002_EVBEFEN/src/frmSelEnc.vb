@@ -144,12 +144,24 @@ Public Class frmSelEnc
         If Linha Is Nothing Then Exit Sub
         Dim x As New frmValor("Qt. Carga (Máx. " & CDec(Linha("C2")).ToString("#,##0.00") & ")", ContentAlignment.TopRight)
         x.Pai = Me
+        AddHandler x.Load, AddressOf EsconderPreco
         x.ShowDialog()
         ' The keypad gives digits and "." whatever the culture, which Val reads.
         If x.Ok And x.StrValor.Length > 0 Then
             CarregarLinha(CDec(Val(x.StrValor)))
         End If
         x.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' A quantity has no price: hides the keypad's price box, after frmValor's own Load has
+    ''' shown it.
+    ''' </summary>
+    Private Sub EsconderPreco(ByVal sender As Object, ByVal e As System.EventArgs)
+        With CType(sender, frmValor)
+            .Panel_PVP.Visible = False
+            .Pn_Sp.Visible = False
+        End With
     End Sub
 
     ''' <summary>
