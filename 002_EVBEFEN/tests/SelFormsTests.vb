@@ -1,0 +1,272 @@
+Imports System.Data.SqlClient
+Imports System.Windows.Forms
+Imports EVBEFEN.Aplicacao
+
+''' <summary>
+''' Jobs that frmSelEnc (customer order loading, J13) and frmSelCmp/frmFinal (assistance request,
+''' J16) complete, against the SQL Server stand-in. Modal dialogs (frmValor, frmSelCmp, frmFinal,
+''' message boxes) are answered from a timer that runs inside their modal loop.
+''' </summary>
+Public Class SelFormsTests
+
+    ''' <summary>
+    ''' Answers the dialogs that open while a test drives a form: the next open form of a queued
+    ''' type gets its action, and every message box is closed and its text kept.
+    ''' </summary>
+    Private NotInheritable Class Dialogos
+        Implements IDisposable
+
+        Private ReadOnly m_Timer As New Timer With {.Interval = 100}
+        Private ReadOnly m_Accoes As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+        Public ReadOnly Mensagens As New List(Of String)
+
+        Public Sub New()
+            AddHandler m_Timer.Tick, AddressOf Verificar
+            m_Timer.Start()
+        End Sub
+
+        Public Sub Quando(Of T As Form)(ByVal accao As Action(Of T))
+            m_Accoes.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) accao(CType(f, T))))
+        End Sub
+
+        Private Sub Verificar(ByVal sender As Object, ByVal e As EventArgs)
+            For Each f As Form In New ArrayList(Application.OpenForms)
+                If Not f.Visible Then Continue For
+                If f.GetType().Name = "MessageBoxForm" Then
+                    Dim texto = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                    Mensagens.Add(If(texto Is Nothing, f.Text, CStr(texto.GetValue(f))))
+                    f.Close()
+                    Return
+                End If
+                If m_Accoes.Count > 0 AndAlso m_Accoes(0).Key Is f.GetType() Then
+                    Dim accao = m_Accoes(0).Value
+                    m_Accoes.RemoveAt(0)
+                    accao(f)
+                    Return
+                End If
+            Next
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            m_Timer.Stop()
+            m_Timer.Dispose()
+        End Sub
+    End Class
+
+    Private Shared Function Ler(ByVal bd As BaseDadosTeste, ByVal sql As String) As DataTable
+        Dim t As New DataTable
+        Using cn As New SqlConnection(bd.ConnectionString)
+            Using da As New SqlDataAdapter(sql, cn)
+                da.Fill(t)
+            End Using
+        End Using
+        Return t
+    End Function
+
+    Private Shared Function NovaApp() As clsDadosApp
+        Dim pasta As String = IO.Path.Combine(IO.Path.GetTempPath(), "evb" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(pasta)
+        Dim app As New clsDadosApp(pasta, "1.0")
+        app.ID = 1001
+        Return app
+    End Function
+
+    Private Shared Function NovoUser() As ClsGereUsers
+        Dim user As New ClsGereUsers(New clsComandoInv(""))
+        user.Codigo = "OP1"
+        Return user
+    End Function
+
+    ''' <summary>
+    ''' Customer C1 (IdEntidade 1) with an order EC 2024/7: line 1002 of P10 (5 ordered, 1 already
+    ''' supplied), line 1003 of P11 (serial numbers, 3 ordered) and, in order EC 2024/8, line 1004
+    ''' of P11 (1 ordered). Invoices FT 2024/15 and FT 2024/40 of P10 to C1, FT 2024/50 of P10 to
+    ''' customer C2.
+    ''' </summary>
+    Private Shared Sub Semear(ByVal bd As BaseDadosTeste)
+        For Each q As String In New String() {
+            "INSERT INTO Armazem (IdArmazem, CodArmazem, DescArmazem) VALUES (7, '01', 'Central')",
+            "INSERT INTO Cliente (IdEntidade, CodEntidade, NomeEntidade, MoraEntidade, LocaEntidade, CpostalEntidade, Obs3Entidade, ContenciosoEntidade, IdZonaEntidade, ActivaEntidade) VALUES (1, 'C1', 'Loja Central', 'Rua A', 'Braga', '4700', 'FT', 0, 0, 1)",
+            "INSERT INTO Cliente (IdEntidade, CodEntidade, NomeEntidade, MoraEntidade, LocaEntidade, CpostalEntidade, Obs3Entidade, ContenciosoEntidade, IdZonaEntidade, ActivaEntidade) VALUES (2, 'C2', 'Outra Loja', 'Rua B', 'Porto', '4000', 'FT', 0, 0, 1)",
+            "INSERT INTO Produto (IdProduto, RefProduto, DescProduto, CodBarraProduto, UsoNSProduto, IdTPAssist, IdMarca) VALUES (10, 'P10', 'Aspirador X200', '5601', 0, 0, 0)",
+            "INSERT INTO Produto (IdProduto, RefProduto, DescProduto, CodBarraProduto, UsoNSProduto, IdTPAssist, IdMarca) VALUES (11, 'P11', 'Televisor 40', '5602', 1, 0, 0)",
+            "INSERT INTO TipoDocumento (IdTipoDoc, CodTipoDoc, TipoDoc, MovStockDoc, TipoMovDoc, TipoStockDoc, DestTipoDoc) VALUES (1, 'FT', 0, 1, 0, 0, 2)",
+            "INSERT INTO TipoDocumento (IdTipoDoc, CodTipoDoc, TipoDoc, MovStockDoc, TipoMovDoc, TipoStockDoc, DestTipoDoc) VALUES (2, 'EC', 0, 1, 0, 2, 2)",
+            "INSERT INTO Documento (IdDocumento, IdTipoDoc, NumDocumento, IdEntidade, TxtNumDocumento, DataEmiDocumento) VALUES (100, 1, 15, 1, 'FT 2024/15', '2024-03-05')",
+            "INSERT INTO Documento (IdDocumento, IdTipoDoc, NumDocumento, IdEntidade, TxtNumDocumento, DataEmiDocumento) VALUES (101, 1, 40, 1, 'FT 2024/40', '2024-06-10')",
+            "INSERT INTO Documento (IdDocumento, IdTipoDoc, NumDocumento, IdEntidade, TxtNumDocumento, DataEmiDocumento) VALUES (102, 2, 7, 1, 'EC 2024/7', '2024-07-01')",
+            "INSERT INTO Documento (IdDocumento, IdTipoDoc, NumDocumento, IdEntidade, TxtNumDocumento, DataEmiDocumento) VALUES (103, 2, 8, 1, 'EC 2024/8', '2024-07-02')",
+            "INSERT INTO Documento (IdDocumento, IdTipoDoc, NumDocumento, IdEntidade, TxtNumDocumento, DataEmiDocumento) VALUES (104, 1, 50, 2, 'FT 2024/50', '2024-08-01')",
+            "INSERT INTO LinhaDocumento (IdLinhaDoc, IdDocumento, IdProduto, NumLinhaDoc, DesProduto, QuantLinhaDoc, QuantGastaLinhaDoc) VALUES (1000, 100, 10, 1, 'Aspirador X200', 1, 0)",
+            "INSERT INTO LinhaDocumento (IdLinhaDoc, IdDocumento, IdProduto, NumLinhaDoc, DesProduto, QuantLinhaDoc, QuantGastaLinhaDoc) VALUES (1001, 101, 10, 1, 'Aspirador X200', 2, 0)",
+            "INSERT INTO LinhaDocumento (IdLinhaDoc, IdDocumento, IdProduto, NumLinhaDoc, DesProduto, QuantLinhaDoc, QuantGastaLinhaDoc) VALUES (1002, 102, 10, 1, 'Aspirador X200', 5, 1)",
+            "INSERT INTO LinhaDocumento (IdLinhaDoc, IdDocumento, IdProduto, NumLinhaDoc, DesProduto, QuantLinhaDoc, QuantGastaLinhaDoc) VALUES (1003, 102, 11, 2, 'Televisor 40', 3, 0)",
+            "INSERT INTO LinhaDocumento (IdLinhaDoc, IdDocumento, IdProduto, NumLinhaDoc, DesProduto, QuantLinhaDoc, QuantGastaLinhaDoc) VALUES (1004, 103, 11, 1, 'Televisor 40', 1, 0)",
+            "INSERT INTO LinhaDocumento (IdLinhaDoc, IdDocumento, IdProduto, NumLinhaDoc, DesProduto, QuantLinhaDoc, QuantGastaLinhaDoc) VALUES (1005, 104, 10, 1, 'Aspirador X200', 1, 0)",
+            "INSERT INTO MovimentoEnc (IdEntidade, IdLinhaDoc, IdProduto, TipoMovEnc) VALUES (1, 1002, 10, 1)",
+            "INSERT INTO MovimentoEnc (IdEntidade, IdLinhaDoc, IdProduto, TipoMovEnc) VALUES (1, 1003, 11, 1)",
+            "INSERT INTO MovimentoEnc (IdEntidade, IdLinhaDoc, IdProduto, TipoMovEnc) VALUES (1, 1004, 11, 1)"}
+            bd.Executar(q)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The customer and warehouse steps of frmFactura (ValidarArmazemCliente), which build the
+    ''' device's work tables EncPDA1001/EncNS1001/EncTx1001.
+    ''' </summary>
+    Private Shared Function NovaCarga(ByVal bd As BaseDadosTeste) As clsFactura
+        Dim doc As New clsFactura(bd.ConnectionString, "1001", 1, "OP1")
+        Assert.True(doc.PesquisaEntidade("C1"), doc.Message)
+        Assert.True(doc.PesquisaArmazem("01"), doc.Message)
+        Return doc
+    End Function
+
+    <Fact>
+    Public Sub CargaDeEncomendaPorQuantidadeENumeroDeSerieFechaPedidoTipo5()
+        Using bd As New BaseDadosTeste(), dlg As New Dialogos()
+            Semear(bd)
+            Dim doc As clsFactura = NovaCarga(bd)
+            Using cn As New SqlConnection(bd.ConnectionString)
+                cn.Open()
+                ' P10: quantity 3 on its only order line, typed on the keypad.
+                Assert.True(doc.ValidaQtEncProduto("5601"), doc.Message)
+                Using f As New frmSelEnc(doc, cn, NovaApp(), NovoUser())
+                    f.Show()
+                    dlg.Quando(Of frmValor)(Sub(v)
+                                                v.Tecla_3.PerformClick()
+                                                v.Botao_OK.PerformClick()
+                                            End Sub)
+                    f.btQt.PerformClick()
+                    f.btClose.PerformClick()
+                End Using
+                ' P11: one serial number on its first order line (1003), scanned.
+                Assert.True(doc.ValidaQtEncProduto("P11"), doc.Message)
+                Using f As New frmSelEnc(doc, cn, NovaApp(), NovoUser())
+                    f.Show()
+                    f.EcrNS.Text = "SN-1"
+                    f.btInserir.PerformClick()
+                    Assert.Equal(New Object() {"SN-1"}, f.ListNS.Items.Cast(Of Object).ToArray())
+                    f.btClose.PerformClick()
+                End Using
+            End Using
+            Assert.Empty(dlg.Mensagens)
+            Assert.True(doc.ValidaQtEncProduto("P10"), doc.Message)
+            Assert.Equal(3D, doc.Produto.QtCarga)
+
+            Assert.True(doc.FecharPedido(2024, 7, 2, 10, 30, 2, "Transportadora X", True, False, False), doc.Message)
+
+            Dim op As DataTable = Ler(bd, "SELECT IdOp, TipoOp, StatusOp, IdEntidade, IdArmazem, CodPdaOP FROM PdaOPMaster")
+            Assert.Equal(1, op.Rows.Count)
+            Assert.Equal(New Object() {5, 0, 1, 7, "1001"}, op.Rows(0).ItemArray.Skip(1).Select(Function(v) If(TypeOf v Is String, v, CObj(CInt(v)))).ToArray())
+            Dim idOp As Integer = CInt(op.Rows(0)("IdOp"))
+            Dim det As DataTable = Ler(bd, "SELECT IdOp, IdLinhaDoc, IdProduto, QtLinOP FROM PdaOpDetail ORDER BY IdLinhaDoc")
+            Assert.Equal(2, det.Rows.Count)
+            Assert.Equal(New Decimal() {idOp, 1002, 10, 3}, det.Rows(0).ItemArray.Select(Function(v) CDec(v)).ToArray())
+            Assert.Equal(New Decimal() {idOp, 1003, 11, 1}, det.Rows(1).ItemArray.Select(Function(v) CDec(v)).ToArray())
+            Dim ns As DataTable = Ler(bd, "SELECT IdOp, IdLinhaDoc, IdProduto, NS FROM PdaOpDetNS")
+            Assert.Equal(1, ns.Rows.Count)
+            Assert.Equal(New Object() {idOp, 1003, 11, "SN-1"}, ns.Rows(0).ItemArray.Select(Function(v) If(TypeOf v Is String, v, CObj(CInt(v)))).ToArray())
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' What the loading refuses, where frmSelEnc would stop on a message box: a quantity above
+    ''' what the line still holds on order, a serial already loaded, a serial removed from a line
+    ''' that does not hold it (which must leave that line's quantity alone), and, in the form, a
+    ''' serial on a line already complete.
+    ''' </summary>
+    <Fact>
+    Public Sub CargaRecusaQuantidadeAcimaDaEncomendaENumerosDeSerieInvalidos()
+        Using bd As New BaseDadosTeste(), dlg As New Dialogos()
+            Semear(bd)
+            Dim doc As clsFactura = NovaCarga(bd)
+            Using cn As New SqlConnection(bd.ConnectionString)
+                cn.Open()
+                Dim carga As New ClsCarga(cn, "1001")
+                Assert.False(carga.Carregar(10, 1002, 5))
+                Assert.Equal("Quantidade a carregar é inválida.", carga.Mensagem)
+
+                Assert.True(carga.InserirNS(11, 1003, "SN-1"), carga.Mensagem)
+                Assert.False(carga.InserirNS(11, 1004, "SN-1"))
+                Assert.Equal("Nº de Série já está na carga.", carga.Mensagem)
+                Assert.False(carga.RemoverNS(11, 1004, "SN-1"))
+                Assert.Equal("Nº de Série indicado não está em carga.", carga.Mensagem)
+
+                ' Line 1004 holds one unit: the second serial is refused by the form.
+                Assert.True(doc.ValidaQtEncProduto("P11"), doc.Message)
+                Using f As New frmSelEnc(doc, cn, NovaApp(), NovoUser())
+                    f.Show()
+                    f.GridEnc.CurrentRowIndex = 1
+                    f.EcrNS.Text = "SN-2"
+                    f.btInserir.PerformClick()
+                    f.EcrNS.Text = "SN-3"
+                    f.btInserir.PerformClick()
+                    f.btClose.PerformClick()
+                End Using
+            End Using
+            Assert.Equal(New String() {"Linha já está completa."}, dlg.Mensagens.ToArray())
+
+            Dim enc As DataTable = Ler(bd, "SELECT IdLinhaDoc, QtCarga FROM EncPDA1001 ORDER BY IdLinhaDoc")
+            Assert.Equal(New Decimal() {0, 1, 1}, enc.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("QtCarga"))).ToArray())
+            Dim ns As DataTable = Ler(bd, "SELECT IdLinhaDoc, NS FROM EncNS1001 ORDER BY NS")
+            Assert.Equal(New String() {"1003 SN-1", "1004 SN-2"}, ns.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0)) & " " & CStr(r(1))).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PedidoDeAssistenciaComDocumentoDeCompraEConsumidorFinal()
+        Using bd As New BaseDadosTeste(), dlg As New Dialogos()
+            Semear(bd)
+            bd.Executar("INSERT INTO PedidoAssistencia (NumPedido, IdEntidade) VALUES (41, 2)")
+            Using f As New frmPedido(bd.ConnectionString, NovaApp(), NovoUser())
+                f.Show()
+                f.EcrEntidade.Text = "C1"
+                f.btCliente.PerformClick()
+                f.EcrExterna.Text = "RX-9"
+                dlg.Quando(Of frmFinal)(Sub(c)
+                                            c.EcrNome.Text = "Maria Silva"
+                                            c.EcrMorada.Text = "Rua Direita 5"
+                                            c.EcrLocalidade.Text = "Braga"
+                                            c.EcrCPostal.Text = "4700-001"
+                                            c.EcrTelefone.Text = "253000000"
+                                            c.EcrNotas.Text = "Ligar depois das 18h"
+                                            c.btOK.PerformClick()
+                                        End Sub)
+                f.Button1.PerformClick()
+                Assert.Equal("Maria Silva", f.EcrConsumidor.Text)
+
+                f.btOK.PerformClick()
+                f.EcrProduto.Text = "P10"
+                f.btProduto.PerformClick()
+                f.EcrSerie.Text = "SN-77"
+                f.btOK.PerformClick()
+                f.EcrInfo1.Text = "Não liga"
+                f.btOK.PerformClick()
+
+                ' The newest sale of P10 to C1 is FT 2024/40: the later order of C1 and the later
+                ' invoice of C2 are not purchases by C1.
+                f.ChkDocNosso.CheckState = CheckState.Checked
+                Dim vendas As Integer = -1
+                dlg.Quando(Of frmSelCmp)(Sub(s)
+                                             vendas = CType(s.GridDoc.DataSource, DataTable).Rows.Count
+                                             s.btOK.PerformClick()
+                                         End Sub)
+                f.btn_pesq.PerformClick()
+                Assert.Equal(2, vendas)
+                Assert.Equal("FT 2024/40", f.EcrFTNossa.Text)
+                Assert.Equal(New Date(2024, 6, 10), f.DtFTNossa.Value.Date)
+
+                f.btOK.PerformClick()
+                f.btOK.PerformClick()
+            End Using
+            Assert.Equal(New String() {"Foi Gerado o Pedido nº 000000042"}, dlg.Mensagens.ToArray())
+
+            Dim p As DataTable = Ler(bd, "SELECT NumPedido, IdEntidade, IdProduto, NSerie, MotivoPedido, RefExtPedido, TemDocPedido, NossaFactura, DtNossaFactura, " &
+                                     "NomeConsumidor, MoraConsumidor, LocaConsumidor, CPostalConsumidor, TelefConsumidor, ObsConsumidor FROM PedidoAssistencia WHERE NumPedido = 42")
+            Assert.Equal(1, p.Rows.Count)
+            Assert.Equal(New String() {"42", "1", "10", "SN-77", "Não liga", "RX-9", "1", "FT 2024/40", "2024-06-10",
+                                       "Maria Silva", "Rua Direita 5", "Braga", "4700-001", "253000000", "Ligar depois das 18h"},
+                         p.Rows(0).ItemArray.Select(Function(v) v.ToString()).ToArray())
+        End Using
+    End Sub
+End Class
