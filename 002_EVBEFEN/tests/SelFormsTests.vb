@@ -18,6 +18,7 @@ Public Class SelFormsTests
 
         Private ReadOnly m_Timer As New Timer With {.Interval = 100}
         Private ReadOnly m_Accoes As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+        Private ReadOnly m_Respostas As New List(Of DialogResult)
         Public ReadOnly Mensagens As New List(Of String)
 
         Public Sub New()
@@ -29,13 +30,23 @@ Public Class SelFormsTests
             m_Accoes.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) accao(CType(f, T))))
         End Sub
 
+        ''' <summary>The answer to the next message box (by default it is closed).</summary>
+        Public Sub Responder(ByVal r As DialogResult)
+            m_Respostas.Add(r)
+        End Sub
+
         Private Sub Verificar(ByVal sender As Object, ByVal e As EventArgs)
             For Each f As Form In New ArrayList(Application.OpenForms)
                 If Not f.Visible Then Continue For
                 If f.GetType().Name = "MessageBoxForm" Then
                     Dim texto = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                     Mensagens.Add(If(texto Is Nothing, f.Text, CStr(texto.GetValue(f))))
-                    f.Close()
+                    If m_Respostas.Count > 0 Then
+                        f.DialogResult = m_Respostas(0)
+                        m_Respostas.RemoveAt(0)
+                    Else
+                        f.Close()
+                    End If
                     Return
                 End If
                 If m_Accoes.Count > 0 AndAlso m_Accoes(0).Key Is f.GetType() Then
@@ -125,39 +136,55 @@ Public Class SelFormsTests
     Public Sub CargaDeEncomendaPorQuantidadeENumeroDeSerieFechaPedidoTipo5()
         Using bd As New BaseDadosTeste(), dlg As New Dialogos()
             Semear(bd)
-            Dim doc As clsFactura = NovaCarga(bd)
-            Using cn As New SqlConnection(bd.ConnectionString)
-                cn.Open()
-                ' P10: quantity 3 on its only order line, typed on the keypad.
-                Assert.True(doc.ValidaQtEncProduto("5601"), doc.Message)
-                Using f As New frmSelEnc(doc, cn, NovaApp(), NovoUser())
-                    f.Show()
-                    dlg.Quando(Of frmValor)(Sub(v)
-                                                v.Tecla_3.PerformClick()
-                                                v.Botao_OK.PerformClick()
-                                            End Sub)
-                    f.btQt.PerformClick()
-                    f.btClose.PerformClick()
-                End Using
-                ' P11: one serial number on its first order line (1003), scanned.
-                Assert.True(doc.ValidaQtEncProduto("P11"), doc.Message)
-                Using f As New frmSelEnc(doc, cn, NovaApp(), NovoUser())
-                    f.Show()
-                    f.EcrNS.Text = "SN-1"
-                    f.btInserir.PerformClick()
-                    Assert.Equal(New Object() {"SN-1"}, f.ListNS.Items.Cast(Of Object).ToArray())
-                    f.btClose.PerformClick()
-                End Using
+            bd.Executar("INSERT INTO TabTabelas (CodTab, NumLinTab, DescTab) VALUES ('M', '01', 'Transportadora X')")
+            Variaveis.sConnectionDados = bd.ConnectionString
+            Using f As New frmFactura(bd.ConnectionString, NovaApp(), NovoUser())
+                f.Show()
+                f.EcrEntidade.Text = "C1"
+                f.btCliente.PerformClick()
+                f.btOK.PerformClick()
+
+                ' P10: Carregar, quantity 3 on its only order line, typed on the keypad.
+                f.EcrProduto.Text = "5601"
+                f.btProduto.PerformClick()
+                dlg.Quando(Of frmSelEnc)(Sub(s) s.BeginInvoke(New MethodInvoker(AddressOf s.btQt.PerformClick)))
+                dlg.Quando(Of frmValor)(Sub(v)
+                                            v.Tecla_3.PerformClick()
+                                            v.Botao_OK.PerformClick()
+                                        End Sub)
+                dlg.Quando(Of frmSelEnc)(Sub(s) s.btClose.PerformClick())
+                f.Btn_Enc.PerformClick()
+                Assert.Equal("3.00 + ", f.lblAntes.Text.Replace(",", "."))
+
+                ' Back on the product field, P11: Carregar, one serial number scanned on its first
+                ' order line (1003).
+                f.EcrProduto.Focus()
+                f.EcrProduto.Text = "P11"
+                f.btProduto.PerformClick()
+                Dim serie As String = ""
+                dlg.Quando(Of frmSelEnc)(Sub(s)
+                                             s.EcrNS.Text = "SN-1"
+                                             s.btInserir.PerformClick()
+                                             serie = String.Join("|", s.ListNS.Items.Cast(Of Object))
+                                             s.btClose.PerformClick()
+                                         End Sub)
+                f.Btn_Enc.PerformClick()
+                Assert.Equal("SN-1", serie)
+
+                ' Back on the product field, Concluir (no texts to pick), 2 volumes by the first
+                ' shipping method, Gravar.
+                f.EcrProduto.Focus()
+                f.btEnd.PerformClick()
+                f.EcrVol.Text = "2"
+                f.EcrExp.Text = "1"
+                dlg.Responder(DialogResult.Yes)
+                f.btGravar.PerformClick()
             End Using
-            Assert.Empty(dlg.Mensagens)
-            Assert.True(doc.ValidaQtEncProduto("P10"), doc.Message)
-            Assert.Equal(3D, doc.Produto.QtCarga)
+            Assert.Equal(New String() {"Confirma?"}, dlg.Mensagens.ToArray())
 
-            Assert.True(doc.FecharPedido(2024, 7, 2, 10, 30, 2, "Transportadora X", True, False, False), doc.Message)
-
-            Dim op As DataTable = Ler(bd, "SELECT IdOp, TipoOp, StatusOp, IdEntidade, IdArmazem, CodPdaOP FROM PdaOPMaster")
+            Dim op As DataTable = Ler(bd, "SELECT IdOp, TipoOp, StatusOp, IdEntidade, IdArmazem, NVolumesOp, CodPdaOP, ExpedicaoOp FROM PdaOPMaster")
             Assert.Equal(1, op.Rows.Count)
-            Assert.Equal(New Object() {5, 0, 1, 7, "1001"}, op.Rows(0).ItemArray.Skip(1).Select(Function(v) If(TypeOf v Is String, v, CObj(CInt(v)))).ToArray())
+            Assert.Equal(New Object() {5, 0, 1, 7, 2, "1001", "Transportadora X"}, op.Rows(0).ItemArray.Skip(1).Select(Function(v) If(TypeOf v Is String, v, CObj(CInt(v)))).ToArray())
             Dim idOp As Integer = CInt(op.Rows(0)("IdOp"))
             Dim det As DataTable = Ler(bd, "SELECT IdOp, IdLinhaDoc, IdProduto, QtLinOP FROM PdaOpDetail ORDER BY IdLinhaDoc")
             Assert.Equal(2, det.Rows.Count)
