@@ -541,7 +541,7 @@ Public Class clsFactura
                         'Criar o Command 
                         SqlIns = "INSERT INTO PdaOpDetail ( " & _
                             " IdOp, NumLinOp, IdLinhaDoc, IdProduto, QtLinOP, " & _
-                            " Registo, ControloUser, ControloData )" & _
+                            " ControloUser, Registo, ControloData )" & _
                             "VALUES ( " & _
                             m_PedidoID & ", " & I3.ToString() & ", " & L1.ToString() & ", " & _
                             I2.ToString() & ", " & ConverteNumeroSQL(QT.ToString()) & ", " & _

@@ -190,6 +190,7 @@ Public Class SelFormsTests
             Assert.Equal(2, det.Rows.Count)
             Assert.Equal(New Decimal() {idOp, 1002, 10, 3}, det.Rows(0).ItemArray.Select(Function(v) CDec(v)).ToArray())
             Assert.Equal(New Decimal() {idOp, 1003, 11, 1}, det.Rows(1).ItemArray.Select(Function(v) CDec(v)).ToArray())
+            Assert.Equal(New String() {"OP1", "OP1"}, Ler(bd, "SELECT ControloUser FROM PdaOpDetail").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
             Dim ns As DataTable = Ler(bd, "SELECT IdOp, IdLinhaDoc, IdProduto, NS FROM PdaOpDetNS")
             Assert.Equal(1, ns.Rows.Count)
             Assert.Equal(New Object() {idOp, 1003, 11, "SN-1"}, ns.Rows(0).ItemArray.Select(Function(v) If(TypeOf v Is String, v, CObj(CInt(v)))).ToArray())
