@@ -10,7 +10,9 @@ Partial Class frmMain
     Friend WithEvents MenuOpcoes As System.Windows.Forms.MenuItem
     Friend WithEvents MenuProduto As System.Windows.Forms.MenuItem
     Friend WithEvents MenuCompra As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuFactura As System.Windows.Forms.MenuItem
     Friend WithEvents MenuGuia As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuPedido As System.Windows.Forms.MenuItem
     Friend WithEvents MenuCopia As System.Windows.Forms.MenuItem
     Friend WithEvents MenuExport As System.Windows.Forms.MenuItem
     Friend WithEvents MenuSep As System.Windows.Forms.MenuItem
@@ -28,7 +30,9 @@ Partial Class frmMain
         Me.MenuOpcoes = New System.Windows.Forms.MenuItem
         Me.MenuProduto = New System.Windows.Forms.MenuItem
         Me.MenuCompra = New System.Windows.Forms.MenuItem
+        Me.MenuFactura = New System.Windows.Forms.MenuItem
         Me.MenuGuia = New System.Windows.Forms.MenuItem
+        Me.MenuPedido = New System.Windows.Forms.MenuItem
         Me.MenuCopia = New System.Windows.Forms.MenuItem
         Me.MenuExport = New System.Windows.Forms.MenuItem
         Me.MenuSep = New System.Windows.Forms.MenuItem
@@ -54,7 +58,9 @@ Partial Class frmMain
         '
         Me.MenuOpcoes.MenuItems.Add(Me.MenuProduto)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuCompra)
+        Me.MenuOpcoes.MenuItems.Add(Me.MenuFactura)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuGuia)
+        Me.MenuOpcoes.MenuItems.Add(Me.MenuPedido)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuCopia)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuExport)
         Me.MenuOpcoes.MenuItems.Add(Me.MenuSep)
@@ -67,8 +73,12 @@ Partial Class frmMain
         Me.MenuProduto.Text = "Produtos"
         Me.MenuCompra.Enabled = False
         Me.MenuCompra.Text = "Registo de Compra"
+        Me.MenuFactura.Enabled = False
+        Me.MenuFactura.Text = "Carga p/ Facturação"
         Me.MenuGuia.Enabled = False
         Me.MenuGuia.Text = "Guias e Pedidos"
+        Me.MenuPedido.Enabled = False
+        Me.MenuPedido.Text = "Pedido de Assistência"
         Me.MenuCopia.Enabled = False
         Me.MenuCopia.Text = "Preparar Inventário"
         Me.MenuExport.Enabled = False

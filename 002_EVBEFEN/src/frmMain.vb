@@ -127,7 +127,9 @@ Public Class frmMain
         Dim bMenu As Boolean = (Novo = OperacoesUser.Menu)
         Me.MenuProduto.Enabled = bMenu AndAlso m_User.StatusProp(PermissoesUser.auserPROD_FICHA)
         Me.MenuCompra.Enabled = bMenu AndAlso m_Lic.DocPDA
+        Me.MenuFactura.Enabled = bMenu AndAlso m_Lic.DocPDA
         Me.MenuGuia.Enabled = bMenu AndAlso m_Lic.DocPDA
+        Me.MenuPedido.Enabled = bMenu AndAlso m_Lic.Assistencia AndAlso m_User.StatusProp(PermissoesUser.auserAS_AcessoAssistencia)
         Me.MenuCopia.Enabled = bMenu AndAlso m_Lic.InvPDA AndAlso m_User.StatusProp(PermissoesUser.auserINV_Acesso)
         Me.MenuExport.Enabled = bMenu AndAlso m_Lic.InvPDA AndAlso m_User.StatusProp(PermissoesUser.auserINV_Recolha)
         Me.MenuDefault.Enabled = bMenu AndAlso m_User.StatusProp(PermissoesUser.auserGERAL_CONF)
@@ -185,6 +187,16 @@ Public Class frmMain
 
     Private Sub MenuExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuExport.Click
         Dim f As New FrmExport(Variaveis.sConnectionDados, m_App)
+        f.ShowDialog()
+    End Sub
+
+    Private Sub MenuFactura_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuFactura.Click
+        Dim f As New frmFactura(Variaveis.sConnectionDados, m_App, m_User)
+        f.ShowDialog()
+    End Sub
+
+    Private Sub MenuPedido_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPedido.Click
+        Dim f As New frmPedido(Variaveis.sConnectionDados, m_App, m_User)
         f.ShowDialog()
     End Sub
 

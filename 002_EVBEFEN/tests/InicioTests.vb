@@ -8,13 +8,14 @@ Public Class InicioTests
     End Function
 
     ''' <summary>
-    ''' Closes, from inside the modal loops of the start, the dialogs the handler picks; the boxes
-    ''' it closes are listed by their form type and caption.
+    ''' Closes, from inside the modal loops of the start, the dialogs the handler picks among those
+    ''' opened after this call (other tests may leave forms open).
     ''' </summary>
     Private Shared Function Fechar(ByVal Tratar As Func(Of Form, Boolean)) As Timer
         Dim relogio As New Timer With {.Interval = 200}
+        Dim antes As Form() = Application.OpenForms.Cast(Of Form).ToArray()
         AddHandler relogio.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form).Except(antes).ToArray()
                                          If Not TypeOf f Is frmMain AndAlso Tratar(f) Then f.Close()
                                      Next
                                  End Sub
@@ -58,7 +59,9 @@ Public Class InicioTests
             Assert.Contains("SERVER=" & servidor, IO.File.ReadAllText(IO.Path.Combine(pasta, "InstSS.txt")))
             Assert.Contains("ARMAZEM=01", IO.File.ReadAllText(IO.Path.Combine(pasta, "CfgPDA.txt")))
             Assert.Equal("Licença licenca.xml: Ficheiro não existe ou caminho inválido", principal.lblEstado.Text)
-            Assert.False(principal.MenuProduto.Enabled Or principal.MenuCompra.Enabled Or principal.MenuGuia.Enabled Or principal.MenuCopia.Enabled Or principal.MenuExport.Enabled Or principal.MenuDefault.Enabled Or principal.MenuUser.Enabled)
+            For Each m As MenuItem In principal.MenuOpcoes.MenuItems
+                If m IsNot principal.MenuCfg AndAlso m IsNot principal.MenuSep Then Assert.False(m.Enabled, m.Text)
+            Next
             Assert.True(principal.MenuCfg.Enabled And principal.MenuSair.Enabled)
             principal.Close()
         End Using
