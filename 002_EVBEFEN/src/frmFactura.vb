@@ -1383,13 +1383,17 @@ Public Class frmFactura
     End Sub
 
     Private Sub ListTextos_CheckBoxEdit(ByVal sender As System.Object, ByVal e As Renvaren.Controls.SmartGrid.CheckBoxEditEventArgs) Handles ListTextos.CheckBoxEdit
-
-
+        ' The grid has turned the box already; EncTx keeps it, as "+ / -" does, for FecharPedido.
+        Dim myCmd As SqlCommand = m_Conn.CreateCommand
+        myCmd.CommandText = "UPDATE EncTx" & CodigoPDA & " SET LinhaSel = @Sel WHERE IdTx = @IdTx"
+        myCmd.Parameters.AddWithValue("@Sel", If(e.Checked, 1, 0))
+        myCmd.Parameters.AddWithValue("@IdTx", ListTextos.Rows(e.Row)("IdTx"))
+        myCmd.ExecuteNonQuery()
     End Sub
 
     ''' <summary>
     ''' Copies RefProduto of the selected row into the product field and returns to the load screen;
-    ''' it acts only when ActiveRowIndex is above 0. The operator then validates the product with
+    ''' it acts only when a row is active. The operator then validates the product with
     ''' Enter or OK.
     ''' </summary>
     Private Sub btn_SelRef_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_SelRef.Click
@@ -1398,7 +1402,7 @@ Public Class frmFactura
 
         Try
             nRow = Conferir.ActiveRowIndex
-            If nRow > 0 Then
+            If nRow >= 0 Then
                 CodProduto = Conferir.SelectedRow("RefProduto")
                 EcrProduto.Text = CodProduto
                 Call FechaLista()

@@ -104,7 +104,7 @@ Public Class GrelhaTests
     End Sub
 
     ''' <summary>A user's click on a cell, as the grid receives it.</summary>
-    Private Shared Sub Clicar(ByVal grid As SmartGrid, ByVal r As Integer, ByVal c As Integer)
+    Friend Shared Sub Clicar(ByVal grid As SmartGrid, ByVal r As Integer, ByVal c As Integer)
         Dim t As Type = GetType(DataGridView)
         Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
         t.GetMethod("OnCellMouseDown", flags).Invoke(grid, {New DataGridViewCellMouseEventArgs(c, r, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))})

@@ -64,7 +64,7 @@ Public Class SelFormsTests
         End Sub
     End Class
 
-    Private Shared Function Ler(ByVal bd As BaseDadosTeste, ByVal sql As String) As DataTable
+    Friend Shared Function Ler(ByVal bd As BaseDadosTeste, ByVal sql As String) As DataTable
         Dim t As New DataTable
         Using cn As New SqlConnection(bd.ConnectionString)
             Using da As New SqlDataAdapter(sql, cn)
@@ -94,7 +94,7 @@ Public Class SelFormsTests
     ''' of P11 (1 ordered). Invoices FT 2024/15 and FT 2024/40 of P10 to C1, FT 2024/50 of P10 to
     ''' customer C2.
     ''' </summary>
-    Private Shared Sub Semear(ByVal bd As BaseDadosTeste)
+    Friend Shared Sub Semear(ByVal bd As BaseDadosTeste)
         For Each q As String In New String() {
             "INSERT INTO Armazem (IdArmazem, CodArmazem, DescArmazem) VALUES (7, '01', 'Central')",
             "INSERT INTO Cliente (IdEntidade, CodEntidade, NomeEntidade, MoraEntidade, LocaEntidade, CpostalEntidade, Obs3Entidade, ContenciosoEntidade, IdZonaEntidade, ActivaEntidade) VALUES (1, 'C1', 'Loja Central', 'Rua A', 'Braga', '4700', 'FT', 0, 0, 1)",
