@@ -19,8 +19,7 @@ Friend NotInheritable Class Arranque
     Public Sub New()
         Lic = New clsComandoInv(Db.ConnectionString)
         Variaveis.sConnectionDados = Db.ConnectionString
-        Pasta = IO.Path.Combine(IO.Path.GetTempPath(), "evbapp" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(Pasta)
+        Pasta = NovaPasta()
         App = New clsDadosApp(Pasta, "1.0")
         App.GetDados()
         App.ID = 1001

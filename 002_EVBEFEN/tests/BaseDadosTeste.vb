@@ -14,8 +14,7 @@ Public NotInheritable Class BaseDadosTeste
     Public ReadOnly ConnectionString As String
 
     Public Sub New()
-        m_Pasta = IO.Path.Combine(IO.Path.GetTempPath(), "evbsql" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(m_Pasta)
+        m_Pasta = NovaPasta()
         m_Servidor = New SqlServerStandIn.Servidor(0, m_Pasta, Esquema())
         m_Servidor.Start()
         ConnectionString = "SERVER=" & m_Servidor.Endereco.Address.ToString() & "," & m_Servidor.Porta &
@@ -45,6 +44,31 @@ Public NotInheritable Class BaseDadosTeste
                 Return cmd.ExecuteNonQuery()
             End Using
         End Using
+    End Function
+
+    ''' <summary>The rows a query returns.</summary>
+    Public Function Ler(ByVal sql As String) As DataTable
+        Dim t As New DataTable
+        Using da As New SqlDataAdapter(sql, ConnectionString)
+            da.Fill(t)
+        End Using
+        Return t
+    End Function
+
+    ''' <summary>The rows a query returns, each as its values (invariant culture) joined by "|".</summary>
+    Public Function Linhas(ByVal sql As String) As List(Of String)
+        Dim l As New List(Of String)
+        Using cn As New SqlConnection(ConnectionString)
+            cn.Open()
+            Using r As SqlDataReader = New SqlCommand(sql, cn).ExecuteReader()
+                Do While r.Read()
+                    Dim v(r.FieldCount - 1) As Object
+                    r.GetValues(v)
+                    l.Add(String.Join("|", v.Select(Function(x) Convert.ToString(x, Globalization.CultureInfo.InvariantCulture))))
+                Loop
+            End Using
+        End Using
+        Return l
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Windows.Forms
 Imports EVBEFEN.Aplicacao
 
@@ -46,21 +45,6 @@ Public Class CompraTests
         Ecra.Tecla(f.EcrQt, Keys.Enter)
     End Sub
 
-    Private Shared Function Linhas(ByVal a As Arranque, ByVal Sql As String) As List(Of String)
-        Dim l As New List(Of String)
-        Using cn As New SqlConnection(a.Db.ConnectionString)
-            cn.Open()
-            Using r As SqlDataReader = New SqlCommand(Sql, cn).ExecuteReader()
-                Do While r.Read()
-                    Dim v(r.FieldCount - 1) As Object
-                    r.GetValues(v)
-                    l.Add(String.Join("|", v.Select(Function(x) Convert.ToString(x, Globalization.CultureInfo.InvariantCulture))))
-                Loop
-            End Using
-        End Using
-        Return l
-    End Function
-
     <Fact>
     Public Sub RecepcaoDeEncomendaRegistaProdutosEFechaPedido()
         Using a As New Arranque(), ecr As New Ecra()
@@ -83,20 +67,19 @@ Public Class CompraTests
             f.btEnd.PerformClick()
             f.EcrExterna.Text = "REF-1"
             f.EcrNotas.Text = "Entregue"
-            ecr.Resposta = DialogResult.Yes
             f.btGravar.PerformClick()
             Assert.Equal(New String() {"Termina esta carga"}, ecr.Mensagens.ToArray())
             Assert.True(f.Painel01.Visible)
             Assert.Equal("", f.EcrNumero.Text)
 
-            Dim master As List(Of String) = Linhas(a, "SELECT IdOp, CodPdaOP, StatusOp, TipoOp, TipoEntOp, IdEntidade, IdArmazem, UserOp, OpcoesOp FROM PdaOPMaster")
+            Dim master As List(Of String) = a.Db.Linhas("SELECT IdOp, CodPdaOP, StatusOp, TipoOp, TipoEntOp, IdEntidade, IdArmazem, UserOp, OpcoesOp FROM PdaOPMaster")
             Assert.Single(master)
             Dim id As String = master(0).Split("|"c)(0)
             Assert.Equal(id & "|1001|0|1|2|5|2|ANA|10000000000000000000", master(0))
             Assert.Equal(New String() {id & "|1|7|6.000|ANA", id & "|2|8|5.000|ANA"},
-                         Linhas(a, "SELECT IdOp, NumLinOp, IdProduto, QtLinOP, ControloUser FROM PdaOpDetail ORDER BY NumLinOp").ToArray())
+                         a.Db.Linhas("SELECT IdOp, NumLinOp, IdProduto, QtLinOP, ControloUser FROM PdaOpDetail ORDER BY NumLinOp").ToArray())
             Assert.Equal(New String() {"DOC|GF", "DOCID|1000", "OBS|Entregue", "REF|REF-1"},
-                         Linhas(a, "SELECT KeyOp, ValueOp FROM PdaOpInfo WHERE IdOp = " & id & " ORDER BY KeyOp").ToArray())
+                         a.Db.Linhas("SELECT KeyOp, ValueOp FROM PdaOpInfo WHERE IdOp = " & id & " ORDER BY KeyOp").ToArray())
         End Using
     End Sub
 
@@ -119,13 +102,12 @@ Public Class CompraTests
             f.EcrProduto.Text = "P9"
             f.btProduto.PerformClick()
             Assert.Equal("Produto Sem encomendas no fornecedor", ecr.Ultima)
-            Assert.Equal(New String() {"1|7|6.000"}, Linhas(a, "SELECT NumLinOp, IdProduto, QtLinOP FROM PdaOpDetail").ToArray())
+            Assert.Equal(New String() {"1|7|6.000"}, a.Db.Linhas("SELECT NumLinOp, IdProduto, QtLinOP FROM PdaOpDetail").ToArray())
 
-            ecr.Resposta = DialogResult.Yes
             f.btBack.PerformClick()
             Assert.Equal("Confirma a anulação desta carga", ecr.Ultima)
             Assert.True(f.Painel01.Visible)
-            Assert.Empty(Linhas(a, "SELECT IdOp FROM PdaOPMaster UNION ALL SELECT IdOp FROM PdaOpDetail"))
+            Assert.Empty(a.Db.Linhas("SELECT IdOp FROM PdaOPMaster UNION ALL SELECT IdOp FROM PdaOpDetail"))
         End Using
     End Sub
 
@@ -146,7 +128,7 @@ Public Class CompraTests
             Abrir(f, "104")
             Assert.Equal("Documento não é uma encomenda a fornecedor...", f.lblDoc.Text)
             Assert.False(f.btOK.Enabled)
-            Assert.Empty(Linhas(a, "SELECT IdOp FROM PdaOPMaster"))
+            Assert.Empty(a.Db.Linhas("SELECT IdOp FROM PdaOPMaster"))
         End Using
     End Sub
 End Class

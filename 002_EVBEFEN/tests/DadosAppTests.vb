@@ -1,12 +1,6 @@
 Imports EVBEFEN.Aplicacao
 
 Public Class DadosAppTests
-    Private Shared Function NovaPasta() As String
-        Dim p As String = IO.Path.Combine(IO.Path.GetTempPath(), "evb" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(p)
-        Return p
-    End Function
-
     <Fact>
     Public Sub GetDadosCriaFicheiroEGravarDadosLeMesmosValores()
         Dim pasta As String = NovaPasta()

@@ -1,11 +1,15 @@
+Imports System.Windows.Forms
 Imports EVBEFEN.Aplicacao
 
 Public Class DefaultTests
-    ' A warehouse, a supplier order type (stock op 1 * (1*10 + 2) = 12) and a supplier goods-in guide type.
-    Private Shared Sub InserirTabelas(ByVal a As Arranque)
+    ' A warehouse, a supplier order type (stock op 1 * (1*10 + 2) = 12) and a supplier goods-in guide type;
+    ' user ANA logged in.
+    Private Shared Sub Preparar(ByVal a As Arranque)
         a.Db.Executar("INSERT INTO Armazem (IdArmazem, CodArmazem, DescArmazem) VALUES (3, 'A3', 'Loja')")
         a.Db.Executar("INSERT INTO TipoDocumento (IdTipoDoc, CodTipoDoc, TipoDoc, MovStockDoc, TipoMovDoc, TipoStockDoc, DestTipoDoc, ActQuantDoc, ActValorDoc) VALUES (1, 'EF', 0, 1, 1, 2, 2, 0, 0)")
         a.Db.Executar("INSERT INTO TipoDocumento (IdTipoDoc, CodTipoDoc, TipoDoc, MovStockDoc, TipoMovDoc, TipoStockDoc, DestTipoDoc, ActQuantDoc, ActValorDoc) VALUES (2, 'GF', 0, 1, 0, 0, 2, 1, 0)")
+        a.InserirUser("ANA", "segredo", "100")
+        a.Entrar("ANA", "segredo")
     End Sub
 
     Private Shared Function Preencher(ByVal a As Arranque, ByVal Armazem As String, ByVal Numero As String) As frmDefault
@@ -23,9 +27,7 @@ Public Class DefaultTests
     <Fact>
     Public Sub ValoresValidosSaoGravadosEmCfgPDA()
         Using a As New Arranque(), ecr As New Ecra()
-            InserirTabelas(a)
-            a.InserirUser("ANA", "segredo", "100")
-            a.Entrar("ANA", "segredo")
+            Preparar(a)
             Dim f As frmDefault = Preencher(a, "A3", "000042")
             Assert.Empty(ecr.Mensagens)
             Assert.False(f.Visible)
@@ -42,11 +44,11 @@ Public Class DefaultTests
     <Fact>
     Public Sub ArmazemDesconhecidoOuNumeroInvalidoNaoGrava()
         Using a As New Arranque(), ecr As New Ecra()
-            InserirTabelas(a)
-            a.InserirUser("ANA", "segredo", "100")
-            a.Entrar("ANA", "segredo")
+            Preparar(a)
             Dim cfgPda As String = IO.Path.Combine(a.Pasta, "CfgPDA.txt")
             Dim antes As String = IO.File.ReadAllText(cfgPda)
+            ' The form's "... Gravar Dados" boxes ask Yes/No; they get OK, not Yes.
+            ecr.Resposta = DialogResult.OK
 
             Dim f As frmDefault = Preencher(a, "ZZ", "1")
             Assert.Equal("Armazem inválido." & vbCr & "Gravar Dados", ecr.Ultima)

@@ -37,11 +37,10 @@ Public Class FacturaListasTests
                 f.btEnd.PerformClick()
                 GrelhaTests.Clicar(f.ListTextos, 0, 0)
                 f.btn_Exit_texto.PerformClick()
-                ecr.Resposta = DialogResult.Yes
                 f.btGravar.PerformClick()
             End Using
             Assert.Equal(New String() {"Confirma?"}, ecr.Mensagens.ToArray())
-            Dim ns As DataTable = SelFormsTests.Ler(a.Db, "SELECT IdLinhaDoc, IdProduto, NS FROM PdaOpDetNS")
+            Dim ns As DataTable = a.Db.Ler("SELECT IdLinhaDoc, IdProduto, NS FROM PdaOpDetNS")
             Assert.Equal(New String() {"2 0 Frágil"}, ns.Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)).ToArray())
         End Using
     End Sub

@@ -1,21 +1,18 @@
-Imports System.Data.SqlClient
 Imports System.Windows.Forms
 Imports EVBEFEN.Aplicacao
 
 ''' <summary>
 ''' Jobs of frmGuia against the SQL Server stand-in: a transport document (operation 0) and a
 ''' stock-movement order (operations 1-6), driven through the form's controls. Message boxes are
-''' answered Yes/OK by a timer and their texts kept, so the tests can read what the form said.
+''' answered Yes/OK by Ecra and their texts kept, so the tests can read what the form said.
 ''' </summary>
 Public Class GuiaTests
     Implements IDisposable
 
-    Private ReadOnly db As New BaseDadosTeste()
-    Private ReadOnly pasta As String = IO.Path.Combine(IO.Path.GetTempPath(), "evbguia" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly app As clsDadosApp
+    Private ReadOnly a As New Arranque()
+    Private ReadOnly db As BaseDadosTeste = a.Db
     Private ReadOnly frm As EVBEFEN.frmGuia
-    Private ReadOnly caixas As New List(Of String)
-    Private WithEvents relogio As New Timer With {.Interval = 50}
+    Private ReadOnly ecr As Ecra
 
     Public Sub New()
         db.Executar("INSERT INTO Armazem (IdArmazem, CodArmazem, DescArmazem, LocaArmazem, MoraArmazem, CpostalArmazem) VALUES (1, '01', 'Central', 'Porto', 'Rua 2', '4000-001')")
@@ -30,47 +27,20 @@ Public Class GuiaTests
             db.Executar("INSERT INTO PedidoAssistencia (NumPedido, IdEntidade, SituacaoPedido, GarantiaPedido, EstadoPedido) VALUES (@p0, @p1, 1, 0, @p2)", r(0), r(1), r(2))
         Next
 
-        Variaveis.sConnectionDados = db.ConnectionString
-        IO.Directory.CreateDirectory(pasta)
-        app = New clsDadosApp(pasta, "1.0")
-        app.GetDados()
-        app.ID = 7
-        app.Armazem = "01"
+        a.App.ID = 7
+        a.App.Armazem = "01"
         Dim user As New ClsGereUsers(Nothing)
         user.Codigo = "OPER"
-        relogio.Start()
-        frm = New EVBEFEN.frmGuia(db.ConnectionString, app, user, True)
+        ecr = New Ecra()
+        frm = New EVBEFEN.frmGuia(db.ConnectionString, a.App, user, True)
         frm.Show()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        relogio.Stop()
+        ecr.Dispose()
         frm.Dispose()
-        db.Dispose()
-        IO.Directory.Delete(pasta, True)
+        a.Dispose()
     End Sub
-
-    ''' <summary>Answers the open message box (Yes, else OK) and keeps its text.</summary>
-    Private Sub relogio_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles relogio.Tick
-        For Each f As Form In Application.OpenForms
-            If f.GetType().Name.Contains("MessageBox") Then
-                Dim campo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                caixas.Add(If(campo Is Nothing, f.Text, CStr(campo.GetValue(f))))
-                Dim botoes = f.Controls.OfType(Of Button)()
-                Dim b = If(botoes.FirstOrDefault(Function(x) x.Text.Replace("&", "") = "Yes"), botoes.First())
-                b.PerformClick()
-                Exit For
-            End If
-        Next
-    End Sub
-
-    Private Function Ler(ByVal sql As String) As DataTable
-        Dim t As New DataTable
-        Using da As New SqlDataAdapter(sql, db.ConnectionString)
-            da.Fill(t)
-        End Using
-        Return t
-    End Function
 
     Private Shared Function Qt(ByVal v As Object) As String
         Return CDec(v).ToString("0.###", Globalization.CultureInfo.InvariantCulture)
@@ -101,7 +71,7 @@ Public Class GuiaTests
     End Sub
 
     Private Function Contar(ByVal tabela As String) As Integer
-        Return CInt(Ler("SELECT COUNT(*) FROM " & tabela).Rows(0)(0))
+        Return CInt(db.Ler("SELECT COUNT(*) FROM " & tabela).Rows(0)(0))
     End Function
 
     <Fact>
@@ -114,7 +84,7 @@ Public Class GuiaTests
         Linha("5601234567890", "2", "42")
         Linha("P001", "3")
         Linha("P002", "1")
-        Assert.Empty(caixas)
+        Assert.Empty(ecr.Mensagens)
         frm.btEnd.PerformClick()
         frm.EcrVol.Text = "4"
         frm.EcrExp.Text = "0"
@@ -123,22 +93,22 @@ Public Class GuiaTests
         frm.chkEtiq.Checked = False
         frm.btGravar.PerformClick()
 
-        Assert.Equal({"Termina esta carga"}, caixas)
+        Assert.Equal({"Termina esta carga"}, ecr.Mensagens)
         Assert.True(frm.Painel01.Visible)
-        Dim m = Ler("SELECT * FROM PdaOPMaster")
+        Dim m = db.Ler("SELECT * FROM PdaOPMaster")
         Assert.Equal(1, m.Rows.Count)
         Dim op As DataRow = m.Rows(0)
         Assert.Equal({"0007", "0", "2", "1", "10", "1", "4", "VIATURA 1", "11000000000000000000"},
                      {op("CodPdaOP"), op("StatusOp"), op("TipoOp"), op("TipoEntOp"), op("IdEntidade"), op("IdArmazem"), op("NVolumesOp"), op("ExpedicaoOp"), op("OpcoesOp")}.Select(Function(x) CStr(x)).ToArray())
-        Dim d = Ler("SELECT IdProduto, QtLinOP, DescLinOp FROM PdaOpDetail ORDER BY NumLinOp")
+        Dim d = db.Ler("SELECT IdProduto, QtLinOP, DescLinOp FROM PdaOpDetail ORDER BY NumLinOp")
         Assert.Equal({"1:5:42", "2:1:0"}, d.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0)) & ":" & Qt(r(1)) & ":" & CStr(r(2))).ToArray())
-        Dim info = Ler("SELECT KeyOp, ValueOp FROM PdaOpInfo").Rows.Cast(Of DataRow).ToDictionary(Function(r) CStr(r(0)), Function(r) CStr(r(1)))
+        Dim info = db.Ler("SELECT KeyOp, ValueOp FROM PdaOpInfo").Rows.Cast(Of DataRow).ToDictionary(Function(r) CStr(r(0)), Function(r) CStr(r(1)))
         Assert.Equal(11, info.Count)
         Assert.Equal("GT", info("DOC"))
         Assert.Equal("Cliente Um, Filial", info("NOME"))
         Assert.Equal("REF-9", info("REXT"))
         Assert.Equal("Frágil", info("OBS1"))
-        Dim pa = Ler("SELECT NumPedido, EstadoPedido, EncerradoUser FROM PedidoAssistencia ORDER BY NumPedido")
+        Dim pa = db.Ler("SELECT NumPedido, EstadoPedido, EncerradoUser FROM PedidoAssistencia ORDER BY NumPedido")
         Assert.Equal({"42:3:OPER", "44:2:"}, pa.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & r(1) & ":" & Convert.ToString(r(2))).ToArray())
     End Sub
 
@@ -153,15 +123,15 @@ Public Class GuiaTests
         frm.ChkImprimir.Checked = True
         frm.btGravar.PerformClick()
 
-        Dim numero As Integer = New clsDadosApp(pasta, "1.0").Numero
+        Dim numero As Integer = New clsDadosApp(a.Pasta, "1.0").Numero
         Dim ref As String = "PC0007/" & numero.ToString("000000")
-        Assert.Equal({"Termina esta carga", "Pedido:" & ref}, caixas)
-        Dim p As DataRow = Ler("SELECT * FROM PedidoMaster").Rows(0)
+        Assert.Equal({"Termina esta carga", "Pedido:" & ref}, ecr.Mensagens)
+        Dim p As DataRow = db.Ler("SELECT * FROM PedidoMaster").Rows(0)
         Assert.Equal({"PC0007", CStr(numero), "1", "C001", "01"},
                      {p("CodMaqPedido"), p("NumSeqPedido"), p("TipoDocPedido"), p("CodEntPedido"), p("CodArm")}.Select(Function(x) CStr(x)).ToArray())
-        Dim d = Ler("SELECT CodArtLin, QtArtLin FROM PedidoDetail WHERE IdPedidoLin = " & CInt(p("IdPedido")))
+        Dim d = db.Ler("SELECT CodArtLin, QtArtLin FROM PedidoDetail WHERE IdPedidoLin = " & CInt(p("IdPedido")))
         Assert.Equal({"P002:6", "P001:1.5"}, d.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & Qt(r(1))).ToArray())
-        Dim recibo As DataRow = Ler("SELECT * FROM PdaOPMaster").Rows(0)
+        Dim recibo As DataRow = db.Ler("SELECT * FROM PdaOPMaster").Rows(0)
         Assert.Equal({"4", CStr(p("IdPedido")), "0"}, {CStr(recibo("TipoOp")), CStr(recibo("IdDocumento")), CStr(recibo("StatusOp"))})
     End Sub
 
@@ -173,11 +143,11 @@ Public Class GuiaTests
         Assert.False(frm.btOK.Enabled)
         Cabecalho(3, "01", "C001")
         Assert.Equal("Fornecedor", frm.lblEntidade.Text)
-        Assert.Equal({"Entidade Indicada não existe", "Armazem não existe", "Entidade Indicada não existe"}, caixas)
+        Assert.Equal({"Entidade Indicada não existe", "Armazem não existe", "Entidade Indicada não existe"}, ecr.Mensagens)
         Cabecalho(4, "01", "01")
         Assert.True(frm.btOK.Enabled)
         Assert.Equal("Central", frm.EdtNome.Text)
-        Assert.Equal(3, caixas.Count)
+        Assert.Equal(3, ecr.Mensagens.Count)
     End Sub
 
     <Fact>
@@ -190,13 +160,13 @@ Public Class GuiaTests
         Quantidade("0")
         Quantidade("2", "44")
         Assert.Equal({"Produto não existe", "Qt. Inválida para carga.",
-                      "PEDIDO Nº 44 Não existe ou está num estado inválido para esta operação."}, caixas)
+                      "PEDIDO Nº 44 Não existe ou está num estado inválido para esta operação."}, ecr.Mensagens)
         Assert.Equal(0, Contar("EncPDA0007"))
         Quantidade("2")
         Assert.Equal(1, Contar("EncPDA0007"))
 
         frm.btBack.PerformClick()
-        Assert.Equal("Confirma a anulação desta carga", caixas.Last())
+        Assert.Equal("Confirma a anulação desta carga", ecr.Mensagens.Last())
         Assert.Equal(0, Contar("EncPDA0007"))
         Assert.True(frm.Painel01.Visible)
     End Sub
@@ -215,7 +185,7 @@ Public Class GuiaTests
         frm.EcrDia.Text = "28" : frm.EcrHora.Text = "24"
         frm.btGravar.PerformClick()
 
-        Assert.Equal({"Não foram indicados produtos para carga.", "Verifique a data de carga.", "Verifique a hora de carga."}, caixas)
+        Assert.Equal({"Não foram indicados produtos para carga.", "Verifique a data de carga.", "Verifique a hora de carga."}, ecr.Mensagens)
         Assert.Equal(0, Contar("PdaOPMaster"))
     End Sub
 
@@ -229,7 +199,7 @@ Public Class GuiaTests
         frm.btEnd.PerformClick()
         frm.btGravar.PerformClick()
 
-        Assert.StartsWith("Falha ao fechar pedido." & vbCr & "PEDIDO Nº 42 Não encerrado", caixas.Last())
+        Assert.StartsWith("Falha ao fechar pedido." & vbCr & "PEDIDO Nº 42 Não encerrado", ecr.Mensagens.Last())
         Assert.Equal({0, 0, 0}, {Contar("PdaOPMaster"), Contar("PdaOpDetail"), Contar("PdaOpInfo")})
         Assert.True(frm.Painel03.Visible)
     End Sub

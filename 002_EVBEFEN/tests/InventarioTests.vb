@@ -1,5 +1,4 @@
 Imports System.Collections.Generic
-Imports System.Data.SqlClient
 Imports System.Data.SqlServerCe
 Imports System.Linq
 Imports System.Windows.Forms
@@ -10,36 +9,6 @@ Imports EVBEFEN.Aplicacao
 ''' FrmExport, created as frmMain creates them, with the local file named by Variaveis.
 ''' </summary>
 Public Class InventarioTests
-
-    ''' <summary>Answers each message box a job opens with its first button (Yes / OK) and keeps its text.</summary>
-    Private NotInheritable Class Caixas
-        Implements IDisposable
-
-        Public ReadOnly Textos As New List(Of String)
-        Private ReadOnly m_Vistas As New HashSet(Of Form)
-        Private WithEvents m_Timer As New Timer() With {.Interval = 50}
-
-        Public Sub New()
-            m_Timer.Start()
-        End Sub
-
-        Private Sub Fechar(ByVal sender As Object, ByVal e As EventArgs) Handles m_Timer.Tick
-            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                If f.GetType().Name <> "MessageBoxForm" OrElse Not f.Visible OrElse Not m_Vistas.Add(f) Then Continue For
-                Textos.Add(CStr(Campo(f, "msgbox_text")))
-                f.DialogResult = If(CType(Campo(f, "msgbox_buttons"), MessageBoxButtons) = MessageBoxButtons.YesNo, DialogResult.Yes, DialogResult.OK)
-            Next
-        End Sub
-
-        ''' <summary>Mono's message box keeps its text and buttons in private fields.</summary>
-        Private Shared Function Campo(ByVal f As Form, ByVal nome As String) As Object
-            Return f.GetType().GetField(nome, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            m_Timer.Dispose()
-        End Sub
-    End Class
 
     ''' <summary>Points the terminal's settings at a new local file, as frmMain does from SDF=.</summary>
     Private Shared Function UsarFicheiro() As String
@@ -82,19 +51,6 @@ Public Class InventarioTests
         End Try
     End Function
 
-    Private Shared Function LerServidor(ByVal bd As BaseDadosTeste, ByVal sql As String) As List(Of String)
-        Dim linhas As New List(Of String)
-        Using cn As New SqlConnection(bd.ConnectionString)
-            cn.Open()
-            Using r As SqlDataReader = New SqlCommand(sql, cn).ExecuteReader()
-                While r.Read()
-                    linhas.Add(String.Join("|", Enumerable.Range(0, r.FieldCount).Select(Function(i) Convert.ToString(r.GetValue(i), Globalization.CultureInfo.InvariantCulture))))
-                End While
-            End Using
-        End Using
-        Return linhas
-    End Function
-
     ''' <summary>A local file holding a counted inventory, in the shape frmCopia makes it.</summary>
     Private Shared Sub FicheiroComContagem()
         Using motor As New SqlCeEngine(Variaveis.sConnSDF)
@@ -124,7 +80,7 @@ Public Class InventarioTests
 
     <Fact>
     Public Sub CopiaConstroiFicheiroLocalComArmazensUtilizadoresInventarioProdutosELicenca()
-        Using bd As New BaseDadosTeste(), caixas As New Caixas()
+        Using bd As New BaseDadosTeste(), ecr As New Ecra()
             bd.Executar("INSERT INTO Armazem (IdArmazem, CodArmazem, DescArmazem, Registo) VALUES (1, '01', 'Loja', '')")
             bd.Executar("INSERT INTO Armazem (IdArmazem, CodArmazem, DescArmazem, Registo) VALUES (2, '02', 'Cave', '')")
             bd.Executar("INSERT INTO Users (IdUsr, CodUsr, NomeUsr, NivelUsr, PwdUsr, CtrlUsr) VALUES (7, 'ANA', 'Ana', 'N1', 'pw', 'c')")
@@ -145,7 +101,7 @@ Public Class InventarioTests
                 f.btOk.PerformClick()
             End Using
 
-            Assert.Equal({"Confirma a criação de Novo Inventário", "Operação concluída"}, caixas.Textos)
+            Assert.Equal({"Confirma a criação de Novo Inventário", "Operação concluída"}, ecr.Mensagens)
             Assert.Equal({"1|01|Loja", "2|02|Cave"}, LerLocal("SELECT IdArmazem, CodArmazem, DescArmazem FROM Armazem ORDER BY IdArmazem"))
             Assert.Equal({"7|ANA|Ana|N1|pw|c"}, LerLocal("SELECT IdUsr, CodUsr, NomeUsr, NivelUsr, PwdUsr, CtrlUsr FROM Users"))
             Assert.Equal({"5|INV1|Anual"}, LerLocal("SELECT IdInv, CodInv, DescInv FROM InvMaster"))
@@ -158,7 +114,7 @@ Public Class InventarioTests
 
     <Fact>
     Public Sub AnularContagemEsvaziaInvDetailEPassaAoModoCopia()
-        Using caixas As New Caixas()
+        Using ecr As New Ecra()
             UsarFicheiro()
             FicheiroComContagem()
             Using f As New frmCopia("", New clsComandoInv(""))
@@ -169,50 +125,49 @@ Public Class InventarioTests
                 f.btOk.PerformClick()
                 Assert.True(f.PanelFiltro.Visible)
             End Using
-            Assert.Equal({"Confirma a anulação da contagem"}, caixas.Textos)
+            Assert.Equal({"Confirma a anulação da contagem"}, ecr.Mensagens)
             Assert.Equal(0, Local("DELETE FROM InvDetail"))
         End Using
     End Sub
 
     <Fact>
     Public Sub ExportarEscreveInvPDAMarcaLinhasEEnviarTodasReenvia()
-        Using bd As New BaseDadosTeste(), caixas As New Caixas()
-            bd.Executar("INSERT INTO InvMaster (IdInv, CodInv, DescInv, Registo, ProcessadoInv) VALUES (5, 'INV1', 'Anual', '', 0)")
+        Using a As New Arranque(), ecr As New Ecra()
+            a.Db.Executar("INSERT INTO InvMaster (IdInv, CodInv, DescInv, Registo, ProcessadoInv) VALUES (5, 'INV1', 'Anual', '', 0)")
             UsarFicheiro()
             FicheiroComContagem()
-            Dim info As New clsDadosApp(IO.Path.GetTempPath(), "1.0") With {.ID = 1001}
-            Using f As New FrmExport(bd.ConnectionString, info)
+            Using f As New FrmExport(a.Db.ConnectionString, a.App)
                 f.Show()
                 Assert.Equal("INV1 - Anual", f.lblINV.Text)
                 f.btExport.PerformClick()
             End Using
-            Assert.Equal({"Confirma a exportação de dados", "Operação Concluída"}, caixas.Textos)
+            Assert.Equal({"Confirma a exportação de dados", "Operação Concluída"}, ecr.Mensagens)
             Const Enviadas As String = "SELECT IdInv, CodPDA, IdLinPDA, IdProduto, IdArmazem, RefProduto, QtLinPDA, LocalPDA FROM InvPDA ORDER BY IdLinPDA"
-            Assert.Equal({"5|1001|1|10|1|100|3.5000|A1", "5|1001|2|11|2|M20|12.0000|B2"}, LerServidor(bd, Enviadas))
+            Assert.Equal({"5|1001|1|10|1|100|3.5000|A1", "5|1001|2|11|2|M20|12.0000|B2"}, a.Db.Linhas(Enviadas))
             Assert.Equal({"1", "1"}, LerLocal("SELECT ExportInv FROM InvDetail"))
 
             ' A recount of an exported line goes out only with "send all", which replaces this device's rows.
             Local("UPDATE InvDetail SET QtInv = 4 WHERE RefInv = '100'")
-            Using f As New FrmExport(bd.ConnectionString, info)
+            Using f As New FrmExport(a.Db.ConnectionString, a.App)
                 f.Show()
                 f.ChkExport.Checked = True
                 f.btExport.PerformClick()
             End Using
-            Assert.Equal("Operação Concluída", caixas.Textos.Last())
-            Assert.Equal({"5|1001|1|10|1|100|4.0000|A1", "5|1001|2|11|2|M20|12.0000|B2"}, LerServidor(bd, Enviadas))
+            Assert.Equal("Operação Concluída", ecr.Mensagens.Last())
+            Assert.Equal({"5|1001|1|10|1|100|4.0000|A1", "5|1001|2|11|2|M20|12.0000|B2"}, a.Db.Linhas(Enviadas))
         End Using
     End Sub
 
     <Fact>
     Public Sub FicheiroLocalEmFaltaExportacaoRelataErroECopiaFicaDisponivel()
-        Using bd As New BaseDadosTeste()
+        Using a As New Arranque()
             Dim caminho As String = UsarFicheiro()
-            Using f As New FrmExport(bd.ConnectionString, New clsDadosApp(IO.Path.GetTempPath(), "1.0") With {.ID = 1001})
+            Using f As New FrmExport(a.Db.ConnectionString, a.App)
                 f.Show()
                 Assert.False(f.btExport.Enabled)
                 Assert.Contains(caminho, f.lblINV.Text)
             End Using
-            Using f As New frmCopia(bd.ConnectionString, New clsComandoInv(bd.ConnectionString))
+            Using f As New frmCopia(a.Db.ConnectionString, a.Lic)
                 Arrancar(f)
                 Assert.True(f.PanelFiltro.Visible)
                 Assert.True(f.btOk.Enabled)

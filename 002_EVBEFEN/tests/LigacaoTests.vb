@@ -23,8 +23,7 @@ Public Class LigacaoTests
 
     <Fact>
     Public Sub GetConnectionConstroiLigacaoDoFicheiro()
-        Dim pasta As String = IO.Path.Combine(IO.Path.GetTempPath(), "evb" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(pasta)
+        Dim pasta As String = NovaPasta()
         IO.File.WriteAllLines(IO.Path.Combine(pasta, "InstSS.txt"), New String() {
             "SERVER=127.0.0.1,1500", "DATABASE=LOJA", "UID=pda", "PWD=" & SenhaSS("chave"), "ID=7", "SDF=inv.sdf"})
         Dim cfg As New ClsGetConnection(pasta)

@@ -5,82 +5,9 @@ Imports EVBEFEN.Aplicacao
 ''' <summary>
 ''' Jobs that frmSelEnc (customer order loading, J13) and frmSelCmp/frmFinal (assistance request,
 ''' J16) complete, against the SQL Server stand-in. Modal dialogs (frmValor, frmSelCmp, frmFinal,
-''' message boxes) are answered from a timer that runs inside their modal loop.
+''' message boxes) are answered by Ecra from a timer that runs inside their modal loop.
 ''' </summary>
 Public Class SelFormsTests
-
-    ''' <summary>
-    ''' Answers the dialogs that open while a test drives a form: the next open form of a queued
-    ''' type gets its action, and every message box is closed and its text kept.
-    ''' </summary>
-    Private NotInheritable Class Dialogos
-        Implements IDisposable
-
-        Private ReadOnly m_Timer As New Timer With {.Interval = 100}
-        Private ReadOnly m_Accoes As New List(Of KeyValuePair(Of Type, Action(Of Form)))
-        Private ReadOnly m_Respostas As New List(Of DialogResult)
-        Public ReadOnly Mensagens As New List(Of String)
-
-        Public Sub New()
-            AddHandler m_Timer.Tick, AddressOf Verificar
-            m_Timer.Start()
-        End Sub
-
-        Public Sub Quando(Of T As Form)(ByVal accao As Action(Of T))
-            m_Accoes.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) accao(CType(f, T))))
-        End Sub
-
-        ''' <summary>The answer to the next message box (by default it is closed).</summary>
-        Public Sub Responder(ByVal r As DialogResult)
-            m_Respostas.Add(r)
-        End Sub
-
-        Private Sub Verificar(ByVal sender As Object, ByVal e As EventArgs)
-            For Each f As Form In New ArrayList(Application.OpenForms)
-                If Not f.Visible Then Continue For
-                If f.GetType().Name = "MessageBoxForm" Then
-                    Dim texto = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                    Mensagens.Add(If(texto Is Nothing, f.Text, CStr(texto.GetValue(f))))
-                    If m_Respostas.Count > 0 Then
-                        f.DialogResult = m_Respostas(0)
-                        m_Respostas.RemoveAt(0)
-                    Else
-                        f.Close()
-                    End If
-                    Return
-                End If
-                If m_Accoes.Count > 0 AndAlso m_Accoes(0).Key Is f.GetType() Then
-                    Dim accao = m_Accoes(0).Value
-                    m_Accoes.RemoveAt(0)
-                    accao(f)
-                    Return
-                End If
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            m_Timer.Stop()
-            m_Timer.Dispose()
-        End Sub
-    End Class
-
-    Friend Shared Function Ler(ByVal bd As BaseDadosTeste, ByVal sql As String) As DataTable
-        Dim t As New DataTable
-        Using cn As New SqlConnection(bd.ConnectionString)
-            Using da As New SqlDataAdapter(sql, cn)
-                da.Fill(t)
-            End Using
-        End Using
-        Return t
-    End Function
-
-    Private Shared Function NovaApp() As clsDadosApp
-        Dim pasta As String = IO.Path.Combine(IO.Path.GetTempPath(), "evb" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(pasta)
-        Dim app As New clsDadosApp(pasta, "1.0")
-        app.ID = 1001
-        Return app
-    End Function
 
     Private Shared Function NovoUser() As ClsGereUsers
         Dim user As New ClsGereUsers(New clsComandoInv(""))
@@ -134,11 +61,10 @@ Public Class SelFormsTests
 
     <Fact>
     Public Sub CargaDeEncomendaPorQuantidadeENumeroDeSerieFechaPedidoTipo5()
-        Using bd As New BaseDadosTeste(), dlg As New Dialogos()
-            Semear(bd)
-            bd.Executar("INSERT INTO TabTabelas (CodTab, NumLinTab, DescTab) VALUES ('M', '01', 'Transportadora X')")
-            Variaveis.sConnectionDados = bd.ConnectionString
-            Using f As New frmFactura(bd.ConnectionString, NovaApp(), NovoUser())
+        Using a As New Arranque(), ecr As New Ecra()
+            Semear(a.Db)
+            a.Db.Executar("INSERT INTO TabTabelas (CodTab, NumLinTab, DescTab) VALUES ('M', '01', 'Transportadora X')")
+            Using f As New frmFactura(a.Db.ConnectionString, a.App, NovoUser())
                 f.Show()
                 f.EcrEntidade.Text = "C1"
                 f.btCliente.PerformClick()
@@ -147,12 +73,12 @@ Public Class SelFormsTests
                 ' P10: Carregar, quantity 3 on its only order line, typed on the keypad.
                 f.EcrProduto.Text = "5601"
                 f.btProduto.PerformClick()
-                dlg.Quando(Of frmSelEnc)(Sub(s) s.BeginInvoke(New MethodInvoker(AddressOf s.btQt.PerformClick)))
-                dlg.Quando(Of frmValor)(Sub(v)
+                ecr.Quando(Of frmSelEnc)(Sub(s) s.BeginInvoke(New MethodInvoker(AddressOf s.btQt.PerformClick)))
+                ecr.Quando(Of frmValor)(Sub(v)
                                             v.Tecla_3.PerformClick()
                                             v.Botao_OK.PerformClick()
                                         End Sub)
-                dlg.Quando(Of frmSelEnc)(Sub(s) s.btClose.PerformClick())
+                ecr.Quando(Of frmSelEnc)(Sub(s) s.btClose.PerformClick())
                 f.Btn_Enc.PerformClick()
                 Assert.Equal("3.00 + ", f.lblAntes.Text.Replace(",", "."))
 
@@ -162,7 +88,7 @@ Public Class SelFormsTests
                 f.EcrProduto.Text = "P11"
                 f.btProduto.PerformClick()
                 Dim serie As String = ""
-                dlg.Quando(Of frmSelEnc)(Sub(s)
+                ecr.Quando(Of frmSelEnc)(Sub(s)
                                              s.EcrNS.Text = "SN-1"
                                              s.btInserir.PerformClick()
                                              serie = String.Join("|", s.ListNS.Items.Cast(Of Object))
@@ -177,21 +103,20 @@ Public Class SelFormsTests
                 f.btEnd.PerformClick()
                 f.EcrVol.Text = "2"
                 f.EcrExp.Text = "1"
-                dlg.Responder(DialogResult.Yes)
                 f.btGravar.PerformClick()
             End Using
-            Assert.Equal(New String() {"Confirma?"}, dlg.Mensagens.ToArray())
+            Assert.Equal(New String() {"Confirma?"}, ecr.Mensagens.ToArray())
 
-            Dim op As DataTable = Ler(bd, "SELECT IdOp, TipoOp, StatusOp, IdEntidade, IdArmazem, NVolumesOp, CodPdaOP, ExpedicaoOp FROM PdaOPMaster")
+            Dim op As DataTable = a.Db.Ler("SELECT IdOp, TipoOp, StatusOp, IdEntidade, IdArmazem, NVolumesOp, CodPdaOP, ExpedicaoOp FROM PdaOPMaster")
             Assert.Equal(1, op.Rows.Count)
             Assert.Equal(New Object() {5, 0, 1, 7, 2, "1001", "Transportadora X"}, op.Rows(0).ItemArray.Skip(1).Select(Function(v) If(TypeOf v Is String, v, CObj(CInt(v)))).ToArray())
             Dim idOp As Integer = CInt(op.Rows(0)("IdOp"))
-            Dim det As DataTable = Ler(bd, "SELECT IdOp, IdLinhaDoc, IdProduto, QtLinOP FROM PdaOpDetail ORDER BY IdLinhaDoc")
+            Dim det As DataTable = a.Db.Ler("SELECT IdOp, IdLinhaDoc, IdProduto, QtLinOP FROM PdaOpDetail ORDER BY IdLinhaDoc")
             Assert.Equal(2, det.Rows.Count)
             Assert.Equal(New Decimal() {idOp, 1002, 10, 3}, det.Rows(0).ItemArray.Select(Function(v) CDec(v)).ToArray())
             Assert.Equal(New Decimal() {idOp, 1003, 11, 1}, det.Rows(1).ItemArray.Select(Function(v) CDec(v)).ToArray())
-            Assert.Equal(New String() {"OP1", "OP1"}, Ler(bd, "SELECT ControloUser FROM PdaOpDetail").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
-            Dim ns As DataTable = Ler(bd, "SELECT IdOp, IdLinhaDoc, IdProduto, NS FROM PdaOpDetNS")
+            Assert.Equal(New String() {"OP1", "OP1"}, a.Db.Ler("SELECT ControloUser FROM PdaOpDetail").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+            Dim ns As DataTable = a.Db.Ler("SELECT IdOp, IdLinhaDoc, IdProduto, NS FROM PdaOpDetNS")
             Assert.Equal(1, ns.Rows.Count)
             Assert.Equal(New Object() {idOp, 1003, 11, "SN-1"}, ns.Rows(0).ItemArray.Select(Function(v) If(TypeOf v Is String, v, CObj(CInt(v)))).ToArray())
         End Using
@@ -205,10 +130,10 @@ Public Class SelFormsTests
     ''' </summary>
     <Fact>
     Public Sub CargaRecusaQuantidadeAcimaDaEncomendaENumerosDeSerieInvalidos()
-        Using bd As New BaseDadosTeste(), dlg As New Dialogos()
-            Semear(bd)
-            Dim doc As clsFactura = NovaCarga(bd)
-            Using cn As New SqlConnection(bd.ConnectionString)
+        Using a As New Arranque(), ecr As New Ecra()
+            Semear(a.Db)
+            Dim doc As clsFactura = NovaCarga(a.Db)
+            Using cn As New SqlConnection(a.Db.ConnectionString)
                 cn.Open()
                 Dim carga As New ClsCarga(cn, "1001")
                 Assert.False(carga.Carregar(10, 1002, 5))
@@ -222,7 +147,7 @@ Public Class SelFormsTests
 
                 ' Line 1004 holds one unit: the second serial is refused by the form.
                 Assert.True(doc.ValidaQtEncProduto("P11"), doc.Message)
-                Using f As New frmSelEnc(doc, cn, NovaApp(), NovoUser())
+                Using f As New frmSelEnc(doc, cn, a.App, NovoUser())
                     f.Show()
                     f.GridEnc.CurrentRowIndex = 1
                     f.EcrNS.Text = "SN-2"
@@ -232,26 +157,26 @@ Public Class SelFormsTests
                     f.btClose.PerformClick()
                 End Using
             End Using
-            Assert.Equal(New String() {"Linha já está completa."}, dlg.Mensagens.ToArray())
+            Assert.Equal(New String() {"Linha já está completa."}, ecr.Mensagens.ToArray())
 
-            Dim enc As DataTable = Ler(bd, "SELECT IdLinhaDoc, QtCarga FROM EncPDA1001 ORDER BY IdLinhaDoc")
+            Dim enc As DataTable = a.Db.Ler("SELECT IdLinhaDoc, QtCarga FROM EncPDA1001 ORDER BY IdLinhaDoc")
             Assert.Equal(New Decimal() {0, 1, 1}, enc.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("QtCarga"))).ToArray())
-            Dim ns As DataTable = Ler(bd, "SELECT IdLinhaDoc, NS FROM EncNS1001 ORDER BY NS")
+            Dim ns As DataTable = a.Db.Ler("SELECT IdLinhaDoc, NS FROM EncNS1001 ORDER BY NS")
             Assert.Equal(New String() {"1003 SN-1", "1004 SN-2"}, ns.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0)) & " " & CStr(r(1))).ToArray())
         End Using
     End Sub
 
     <Fact>
     Public Sub PedidoDeAssistenciaComDocumentoDeCompraEConsumidorFinal()
-        Using bd As New BaseDadosTeste(), dlg As New Dialogos()
-            Semear(bd)
-            bd.Executar("INSERT INTO PedidoAssistencia (NumPedido, IdEntidade) VALUES (41, 2)")
-            Using f As New frmPedido(bd.ConnectionString, NovaApp(), NovoUser())
+        Using a As New Arranque(), ecr As New Ecra()
+            Semear(a.Db)
+            a.Db.Executar("INSERT INTO PedidoAssistencia (NumPedido, IdEntidade) VALUES (41, 2)")
+            Using f As New frmPedido(a.Db.ConnectionString, a.App, NovoUser())
                 f.Show()
                 f.EcrEntidade.Text = "C1"
                 f.btCliente.PerformClick()
                 f.EcrExterna.Text = "RX-9"
-                dlg.Quando(Of frmFinal)(Sub(c)
+                ecr.Quando(Of frmFinal)(Sub(c)
                                             c.EcrNome.Text = "Maria Silva"
                                             c.EcrMorada.Text = "Rua Direita 5"
                                             c.EcrLocalidade.Text = "Braga"
@@ -275,7 +200,7 @@ Public Class SelFormsTests
                 ' invoice of C2 are not purchases by C1.
                 f.ChkDocNosso.CheckState = CheckState.Checked
                 Dim vendas As Integer = -1
-                dlg.Quando(Of frmSelCmp)(Sub(s)
+                ecr.Quando(Of frmSelCmp)(Sub(s)
                                              vendas = CType(s.GridDoc.DataSource, DataTable).Rows.Count
                                              s.btOK.PerformClick()
                                          End Sub)
@@ -287,9 +212,9 @@ Public Class SelFormsTests
                 f.btOK.PerformClick()
                 f.btOK.PerformClick()
             End Using
-            Assert.Equal(New String() {"Foi Gerado o Pedido nº 000000042"}, dlg.Mensagens.ToArray())
+            Assert.Equal(New String() {"Foi Gerado o Pedido nº 000000042"}, ecr.Mensagens.ToArray())
 
-            Dim p As DataTable = Ler(bd, "SELECT NumPedido, IdEntidade, IdProduto, NSerie, MotivoPedido, RefExtPedido, TemDocPedido, NossaFactura, DtNossaFactura, " &
+            Dim p As DataTable = a.Db.Ler("SELECT NumPedido, IdEntidade, IdProduto, NSerie, MotivoPedido, RefExtPedido, TemDocPedido, NossaFactura, DtNossaFactura, " &
                                      "NomeConsumidor, MoraConsumidor, LocaConsumidor, CPostalConsumidor, TelefConsumidor, ObsConsumidor FROM PedidoAssistencia WHERE NumPedido = 42")
             Assert.Equal(1, p.Rows.Count)
             Assert.Equal(New String() {"42", "1", "10", "SN-77", "Não liga", "RX-9", "1", "FT 2024/40", "2024-06-10",
