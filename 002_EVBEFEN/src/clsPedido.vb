@@ -698,7 +698,7 @@ Public Class clsPedido
         If Retorno Then
             Try
                 If rs.Read() Then
-                    numPedido = rs.GetValue(rs.GetOrdinal("Maximo"))
+                    numPedido = Val("" & rs.GetValue(rs.GetOrdinal("Maximo")))
                 Else
                     Retorno = False
                     m_Message = "Falha ao obter o Nº do Pedido"

@@ -222,4 +222,26 @@ Public Class SelFormsTests
                          p.Rows(0).ItemArray.Select(Function(v) v.ToString()).ToArray())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PrimeiroPedidoDeAssistenciaNumaTabelaVaziaRecebeONumero1()
+        Using a As New Arranque(), ecr As New Ecra()
+            Semear(a.Db)
+            Using f As New frmPedido(a.Db.ConnectionString, a.App, NovoUser())
+                f.Show()
+                f.EcrEntidade.Text = "C1"
+                f.btCliente.PerformClick()
+                f.btOK.PerformClick()
+                f.EcrProduto.Text = "P10"
+                f.btProduto.PerformClick()
+                f.btOK.PerformClick()
+                f.btOK.PerformClick()
+                f.btOK.PerformClick()
+                f.btOK.PerformClick()
+            End Using
+            Assert.Equal(New String() {"Foi Gerado o Pedido nº 000000001"}, ecr.Mensagens.ToArray())
+            Assert.Equal("1 1 10", String.Join(" ", a.Db.Ler("SELECT NumPedido, IdEntidade, IdProduto FROM PedidoAssistencia").Rows(0).ItemArray))
+            Assert.Equal("3 1 1", String.Join(" ", a.Db.Ler("SELECT TipoOp, IdEntidade, IdDocumento FROM PdaOPMaster").Rows(0).ItemArray))
+        End Using
+    End Sub
 End Class
