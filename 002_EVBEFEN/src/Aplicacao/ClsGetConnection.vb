@@ -196,7 +196,7 @@ Public Class ClsGetConnection
         Dim i As Integer = 0
         Dim TempReg As String
         Dim sr As System.IO.StreamReader
-        Dim fs As System.IO.FileStream
+        Dim fs As System.IO.FileStream = Nothing
         Dim Err As String = ""
         Dim Campo As String
         ' Cleared first so that, if reading and creation both fail, callers see an empty
@@ -257,6 +257,7 @@ Public Class ClsGetConnection
             Return (True)
         Catch ex As Exception
             ' sem ficheiro
+            If Not fs Is Nothing Then fs.Close()
             Me.m_MsgErro = "Foi criado um novo ficheiro (" & m_Path & ")"
             ' The result of creating the file becomes the result of this call.
             Return (CriarFicheiro(sFile))
