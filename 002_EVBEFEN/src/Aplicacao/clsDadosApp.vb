@@ -72,7 +72,7 @@ Public Class clsDadosApp
         Me.m_LastNumero = 0
         ' The file is read last so its values override the defaults above; if it cannot be opened
         ' it is created from these defaults.
-        Me.GetDados()
+        Me.m_Ok = Me.GetDados()
         Return True
     End Function
 
@@ -253,7 +253,7 @@ Public Class clsDadosApp
         Dim TempReg As String
         Dim TempStr As String
         Dim sr As System.IO.StreamReader
-        Dim fs As System.IO.FileStream
+        Dim fs As System.IO.FileStream = Nothing
         Dim Err As String = ""
         Dim Campo As String
         TempStr = Space(200)
@@ -304,9 +304,11 @@ Public Class clsDadosApp
 
             fs.Close()
 
+            m_Message = "Configurações carregadas"
             Return (True)
         Catch ex As Exception
             ' sem ficheiro
+            If Not fs Is Nothing Then fs.Close()
             m_Message = "Foi criado um novo ficheiro (" & m_Path & ")"
             ' If creation also fails, CriarFicheiro replaces the message above with the failure
             ' text and this call returns False.
@@ -370,8 +372,8 @@ Public Class clsDadosApp
             End If
             Dim tw As IO.StreamWriter
 
-            ' Overwrites the whole file (append is False) using the system default code page.
-            tw = New IO.StreamWriter(MyClass.Path & "\" & Me.m_File, False, System.Text.Encoding.Default)
+            ' Overwrites the whole file (append is False) as UTF-8 without a byte order mark.
+            tw = New IO.StreamWriter(MyClass.Path & "\" & Me.m_File, False, New System.Text.UTF8Encoding(False))
 
             tw.WriteLine("ARMAZEM=" & m_Armazem)
             tw.WriteLine("FGUIA=" & m_FornGuia)
