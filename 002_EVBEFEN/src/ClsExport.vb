@@ -74,7 +74,7 @@ Public Class ClsExport
             m_sConnStr = sConnCe
 
             ' Opcionais
-            m_Inventario = "Falha ao abrir Ligacao ao Sistema Central"
+            m_Inventario = ""
 
         Else
             m_Status = False
@@ -230,7 +230,8 @@ Public Class ClsExport
 
         ComandoLocal = New SqlCeCommand(sTabela, objconnlocal)
 
-        Dim data As SqlCeDataReader
+        Dim data As SqlCeDataReader = Nothing
+        Try
         data = ComandoLocal.ExecuteReader()
 
         If Not data.Read Then
@@ -429,6 +430,12 @@ Public Class ClsExport
             End If
 
         End If
+
+        Catch ex As Exception
+            Status = False
+            Me.m_Message = ex.Message
+            If data IsNot Nothing Then data.Close()
+        End Try
 
         ' Fechar Ligações
         objconnlocal.Close()
