@@ -572,8 +572,8 @@ Public Class clsConfigGDoc
     ''' <summary>
     ''' Returns the next report number and stores it back in the ConfigBase row with IdConf 1: a
     ''' stored "41" gives 42, and NumMapa becomes 42. The caller owns oConn, which must already be
-    ''' open, and no transaction is used here. On a SqlException, mvarErro is -2 and 0 is returned,
-    ''' so 0 means failure.
+    ''' open; the read and the update run in a transaction of their own that locks the row until
+    ''' commit. On a SqlException, mvarErro is -2 and 0 is returned, so 0 means failure.
     ''' </summary>
     Public Function NumSeqMapa(ByVal oConn As SqlClient.SqlConnection) As Integer
         Dim oComm As SqlClient.SqlCommand
@@ -583,11 +583,14 @@ Public Class clsConfigGDoc
         Dim nNum As Integer
         Dim oRs As SqlClient.SqlDataReader
         Dim nMapa As Integer = 0
+        Dim oTrans As SqlClient.SqlTransaction = Nothing
         Try
+            oTrans = oConn.BeginTransaction
             With oComm
                 .Connection = oConn
+                .Transaction = oTrans
                 .CommandType = CommandType.Text
-                .CommandText = "SELECT NumMapa FROM " & CfgTab.ConfigBase & " WHERE IdConf = 1"
+                .CommandText = "SELECT NumMapa FROM " & CfgTab.ConfigBase & " WITH (UPDLOCK, HOLDLOCK) WHERE IdConf = 1"
                 oRs = .ExecuteReader()
             End With
             ' With no IdConf 1 row, nNum stays 0, so 1 is returned and the UPDATE below changes no
@@ -608,7 +611,10 @@ Public Class clsConfigGDoc
                 .CommandText = sSql
                 .ExecuteNonQuery()
             End With
+            oTrans.Commit()
         Catch oFDB As SqlException
+            If Not oRs Is Nothing AndAlso Not oRs.IsClosed Then oRs.Close()
+            If Not oTrans Is Nothing AndAlso Not oTrans.Connection Is Nothing Then oTrans.Rollback()
             mvarErro = -2
             mvarMensagem = "Falha a obter dados nº do mapa:" & oFDB.Message
             nMapa = 0
