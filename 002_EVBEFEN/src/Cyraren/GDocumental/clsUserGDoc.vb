@@ -223,12 +223,11 @@ Public Class clsUserGDoc
     ''' </summary>
     Public Function Permissao(ByVal sCod As String) As Boolean
         Dim i As Integer
-        ' Only Iva, AnularDoc and Supervisor are cleared first. Reflete and RECLASSIFICA keep
-        ' their earlier values when their digit is not 1.
-        Iva = False
-        AnularDoc = False : Supervisor = False
+        ' All five permission flags are cleared first, so a flag is True only when its digit is 1.
+        Iva = False : Reflete = False
+        AnularDoc = False : Supervisor = False : RECLASSIFICA = False
         ' "" & turns Nothing into "". CInt throws on an empty or non-numeric string, which happens
-        ' after the three flags above are already cleared and before LogOn is set.
+        ' after the flags above are already cleared and before LogOn is set.
         i = CInt("" & sCod)
         '***
         '*** A unidade é supervisor..
