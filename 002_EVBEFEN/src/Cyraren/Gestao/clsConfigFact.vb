@@ -2336,7 +2336,7 @@ Public Class clsConfigFact
              ", ChaveLogo = " & CVTextoSQL(mvarChaveLogo)
 
 
-        ' ReservasData, PeriodoDias, MargemMinima and the two control values are concatenated
+        ' ReservasData, PeriodoDias and the two control values are concatenated
         ' without a conversion helper, so they rely on their default string form. Registo and
         ' ControloUser record the save date and CodigoUser.
         sSQL = sSQL & _
@@ -2347,7 +2347,7 @@ Public Class clsConfigFact
          ", Registo = " & CVDataTextoSQL(Today) & _
          ", ControloUser = " & CVTextoSQL(CodigoUser) & _
          ", ControloData = " & CVTextoSQL(mvarPmcData) & _
-         ", MargemMinima = " & mvarMargemMinima & _
+         ", MargemMinima = " & ConverteNumeroSQL(mvarMargemMinima) & _
          ", CtrPVPMinimo = " & mvarControlaPVPMin & _
          ", CtrMargemMinima = " & mvarControlaMargMin
 
@@ -2555,15 +2555,18 @@ Public Class clsConfigFact
     Dim SQLX As String
     Dim LastMapa As Integer
     Dim NewMapa As Integer
+    Dim TrMapa As SqlTransaction = Nothing
     NewMapa = 0
     mvarErro = 0
     ConnConf = oConn.CreateCommand
 
     Try
+      TrMapa = oConn.BeginTransaction
       With ConnConf
         .Connection = oConn
+        .Transaction = TrMapa
         .CommandType = CommandType.Text
-        SQLX = "SELECT NumMapa FROM ConfigBase WHERE IdConf = 1"
+        SQLX = "SELECT NumMapa FROM ConfigBase WITH (UPDLOCK, HOLDLOCK) WHERE IdConf = 1"
 
         .CommandText = SQLX
         Leitor = .ExecuteReader
@@ -2588,10 +2591,18 @@ Public Class clsConfigFact
         .CommandText = SQLX
         .ExecuteNonQuery()
       End With
+      TrMapa.Commit()
     Catch Sx As SqlException
       mvarErro = -2
       mvarMensagem = "Falha a obter dados nº do mapa:" & Sx.Message
       NewMapa = 0
+    Finally
+      If TrMapa IsNot Nothing AndAlso TrMapa.Connection IsNot Nothing Then
+        Try
+          TrMapa.Rollback()
+        Catch
+        End Try
+      End If
     End Try
 
     Return NewMapa
@@ -2607,10 +2618,11 @@ Public Class clsConfigFact
     Dim Idx As Short
 
     ' When ConfigParam lacks the FieldCFG column, the table is created and the method returns at
-    ' once. ConfigBIG is then neither checked nor read until the next load, so on a new database
-    ' the first load creates ConfigParam and the second creates ConfigBIG.
+    ' once. ConfigBIG is also created there when missing, but neither table is read until the next
+    ' load.
     If Not CampoExistetabela("FieldCFG", "ConfigParam", oConn) Then
       LoadOk = CriarTabelaConfigParam(oConn)
+      If LoadOk AndAlso Not CampoExistetabela("FieldCFG", "ConfigBig", oConn) Then LoadOk = CriarTabelaConfigBig(oConn)
       Return LoadOk
     End If
 
@@ -3199,7 +3211,7 @@ Public Class clsConfigFact
   ''' </summary>
   Public Function GetNumExport(ByVal oConn As SqlConnection) As Integer
     Dim LinCmd As SqlCommand
-    Dim Leitor As SqlDataReader
+    Dim Leitor As SqlDataReader = Nothing
     Dim NumUpd As Integer
     Dim sSQL As String
 
@@ -3231,6 +3243,8 @@ Public Class clsConfigFact
       NumUpd = 1
     Catch ex As Exception
       NumUpd = 1
+    Finally
+      If Leitor IsNot Nothing Then Leitor.Close()
     End Try
 
     ' The cache is updated even on the fallback path, so a following PutNumExport compares against
