@@ -678,6 +678,7 @@ Public Class clsUserFact
         Dim sCtrlU As String = ""
         Dim sNivel As String = ""
         Dim bRes As Boolean
+        Dim bOk As Boolean = False
         Dim sNivelEncrip As String = ""
         Dim sPermEncrip As String = ""
 
@@ -739,6 +740,7 @@ Public Class clsUserFact
                         If objCrypt.Valido Then
                             m_UsrGDoc.Permissao(objCrypt.Texto)
                             bRes = True
+                            bOk = True
                         Else
                             bRes = False
                             mvarErro = "#NI#"
@@ -755,7 +757,7 @@ Public Class clsUserFact
             End If
             oReg.Close()
             ConnectCfg.Close()
-            bRes = True
+            bRes = bOk
         Catch ex As Exception
             If bRes Then
                 ConnectCfg.Close()
@@ -844,7 +846,8 @@ Public Class clsUserFact
                         End If
                     End If
                 End If
-            Catch ex As Exception ' Ignorar erros aqui
+            Catch ex As Exception ' Guardar a mensagem do erro
+                mvarMensagem = "Erro ao ler utilizador:" + ex.Message
             End Try
             If Not oReg Is Nothing Then
                 oReg.Close()
