@@ -146,14 +146,13 @@ Public Class GrelhaSS_SQL
     ''' file, not for malformed XML.
     ''' </summary>
     Private Function ReadXML() As Boolean
-        Dim sr As System.IO.TextReader
+        Dim sr As System.IO.TextReader = Nothing
         Dim bOK As Boolean = True
         Dim x As New System.Xml.Serialization.XmlSerializer(GetType(GrelhaMobileSS))
         m_IOErro = False
         Try
             sr = New System.IO.StreamReader(m_FileTXT)
             m_dados = x.Deserialize(sr)
-            sr.Close()
         Catch IOerr As System.IO.IOException
             m_Mensagem = "Erro IO:" & IOerr.Message
             m_IOErro = True
@@ -164,6 +163,8 @@ Public Class GrelhaSS_SQL
         Catch err As Exception
             m_Mensagem = "Erro Geral:" & err.Message
             bOK = False
+        Finally
+            If sr IsNot Nothing Then sr.Close()
         End Try
         ReadXML = bOK
     End Function
