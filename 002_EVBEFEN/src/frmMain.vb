@@ -8,8 +8,8 @@ Imports EVBEFEN.Aplicacao
 Public Class frmMain
 
     ''' <summary>
-    ''' The install folder, i.e. the folder of the running program. ModBase.AppPath and
-    ''' clsDadosApp.PathApp give "", and GetName.CodeBase is a URI outside the device.
+    ''' The install folder, i.e. the folder of the running program. ModBase.AppPath gives the
+    ''' program's file, clsDadosApp.PathApp gives "", and GetName.CodeBase is a URI outside the device.
     ''' </summary>
     Friend PathInstall As String = IO.Path.GetDirectoryName([Assembly].GetExecutingAssembly.Location)
     Private m_Ligacao As ClsGetConnection

@@ -23,7 +23,7 @@ Namespace Cyraren.Rotinas
 
             strMainFile = [Assembly].GetExecutingAssembly.GetModules()(0).FullyQualifiedName
 
-            IO.Path.GetFullPath(strMainFile)
+            strAppPath = IO.Path.GetFullPath(strMainFile)
 
             Return strAppPath
 
