@@ -1065,6 +1065,7 @@ Public Class frmCompra
             myDBConn.Open()
         Catch ex As SqlException
             MsgBox("Abir Ligação:" & ex.Message, MsgBoxStyle.Critical, "Lista de Carga")
+            myDBConn.Dispose()
             Exit Sub
         End Try
 
@@ -1097,7 +1098,11 @@ Public Class frmCompra
         Me.DSData = New DataSet
         ' A new DataSet on each call means the grid always reflects the table as it is at that
         ' moment.
-        DS.Fill(DSData)
+        Try
+            DS.Fill(DSData)
+        Finally
+            myDBConn.Dispose()
+        End Try
 
         ' Formata o grid 
         Me.Painel04.Visible = True
