@@ -185,14 +185,14 @@ Public Class clsFactura
             Try
                 If MyReader.Read() Then
                     m_Ficha.Codigo = Codigo
-                    ' GetValue returns Object, and VB converts it on assignment. A DBNull in any
-                    ' of these columns throws here, and that error is outside DataException, so it
-                    ' is not handled by this Catch.
+                    ' GetValue returns Object, and VB converts it on assignment. A DBNull in ID,
+                    ' Nome or Contencioso throws here, and that error is outside DataException, so it
+                    ' is not handled by this Catch. Address, locality and notes read a DBNull as "".
                     m_Ficha.ID = MyReader.GetValue(MyReader.GetOrdinal("IdEntidade"))
                     m_Ficha.Nome = MyReader.GetValue(MyReader.GetOrdinal("NomeEntidade"))
-                    m_Ficha.Morada = MyReader.GetValue(MyReader.GetOrdinal("MoraEntidade"))
-                    m_Ficha.Localidade = MyReader.GetValue(MyReader.GetOrdinal("LocaEntidade"))
-                    m_Ficha.Documento = MyReader.GetValue(MyReader.GetOrdinal("Obs3Entidade"))
+                    m_Ficha.Morada = MyReader.GetValue(MyReader.GetOrdinal("MoraEntidade")).ToString()
+                    m_Ficha.Localidade = MyReader.GetValue(MyReader.GetOrdinal("LocaEntidade")).ToString()
+                    m_Ficha.Documento = MyReader.GetValue(MyReader.GetOrdinal("Obs3Entidade")).ToString()
                     m_Ficha.Contencioso = MyReader.GetValue(MyReader.GetOrdinal("ContenciosoEntidade"))
                     m_ExisteEntidade = True
                 Else
@@ -299,7 +299,7 @@ Public Class clsFactura
                     m_Produto.ID = MyReader.GetValue(MyReader.GetOrdinal("IdProduto"))
                     m_Produto.Codigo = MyReader.GetValue(MyReader.GetOrdinal("RefProduto"))
                     m_Produto.Designacao = MyReader.GetValue(MyReader.GetOrdinal("DescProduto"))
-                    m_Produto.CodBarras = MyReader.GetValue(MyReader.GetOrdinal("CodBarraProduto"))
+                    m_Produto.CodBarras = MyReader.GetValue(MyReader.GetOrdinal("CodBarraProduto")).ToString()
                     m_Produto.QtEnc = 0
                     m_Produto.QtCarga = 0
                     ' True only when UsoNSProduto is exactly 1. Any other value means the product
@@ -449,7 +449,7 @@ Public Class clsFactura
         Sql = "INSERT INTO PdaOPMaster (CodPdaOP, StatusOp, TipoOp, TipoEntOp, IdEntidade, " & _
             "IdArmazem, UserOp, DataOp, HoraOp, " & _
             " ControloUser, Registo, ControloData ) " & _
-            " VALUES ( " & CVTextoSQL(m_PDACod) & ", -1, 5 , 1, " & m_Ficha.ID & ", " & m_ArmazemID & ", " & _
+            " VALUES ( " & CVTextoSQL(m_PDACod) & ", -1, 5 , " & m_EntidadeTipo & ", " & m_Ficha.ID & ", " & m_ArmazemID & ", " & _
             CVTextoSQL(m_User) & ", CONVERT(nvarchar(10),GetDate(),120) , CONVERT(nvarchar(5),GetDate(),108) , " & _
             CVTextoSQL(m_User) & ", CONVERT(nvarchar(10),GetDate(),120) , CONVERT(nvarchar(10),GetDate(),120) ) "
         ' The header is created with StatusOp -1 and TipoOp 5. It changes to status 0 only in the
@@ -467,9 +467,10 @@ Public Class clsFactura
         End Try
         If bOk Then
             Dim MyReader As SqlDataReader = Nothing
-            ' The new IdOp is taken as the highest IdOp in the table, read inside the same
-            ' transaction just after the insert.
-            Cmd.CommandText = "SELECT MAX(IdOp) As Maximo FROM PdaOPMaster "
+            ' The new IdOp is taken as the highest IdOp among this device's headers still at
+            ' StatusOp -1, read inside the same transaction just after the insert.
+            Cmd.CommandText = "SELECT MAX(IdOp) As Maximo FROM PdaOPMaster " & _
+                " WHERE CodPdaOP = " & CVTextoSQL(m_PDACod) & " AND StatusOp = -1 "
             Try
                 MyReader = Cmd.ExecuteReader()
             Catch ex As SqlException
@@ -791,6 +792,7 @@ Public Class clsFactura
                 bOk = False
                 m_Message = ex.Message
             End Try
+            If bOk Then
             Try
                 If MyReader.Read() Then
                     Try
@@ -809,6 +811,7 @@ Public Class clsFactura
                 bOk = False
                 m_Message = ex.Message
             End Try
+            End If
         End If
         cn.Close()
         Return bOk
