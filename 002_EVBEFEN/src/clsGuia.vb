@@ -407,8 +407,8 @@ Public Class clsGuia
                     m_Ficha.Codigo = Codigo
                     m_Ficha.ID = Reader.GetValue(Reader.GetOrdinal("IdEntidade"))
                     m_Ficha.Nome = Reader.GetValue(Reader.GetOrdinal("NomeEntidade"))
-                    m_Ficha.Morada = Reader.GetValue(Reader.GetOrdinal("MoraEntidade"))
-                    m_Ficha.Localidade = Reader.GetValue(Reader.GetOrdinal("LocaEntidade"))
+                    m_Ficha.Morada = Reader.GetValue(Reader.GetOrdinal("MoraEntidade")).ToString()
+                    m_Ficha.Localidade = Reader.GetValue(Reader.GetOrdinal("LocaEntidade")).ToString()
                     m_Ficha.Cpostal = Reader.GetValue(Reader.GetOrdinal("CpostalEntidade"))
                     m_Ficha.NIF = Reader.GetValue(Reader.GetOrdinal("NCTREntidade"))
                 Else
@@ -543,7 +543,7 @@ Public Class clsGuia
                     m_Produto.ID = Reader.GetValue(Reader.GetOrdinal("IdProduto"))
                     m_Produto.Codigo = Reader.GetValue(Reader.GetOrdinal("RefProduto"))
                     m_Produto.Designacao = Reader.GetValue(Reader.GetOrdinal("DescProduto"))
-                    m_Produto.CodBarras = Reader.GetValue(Reader.GetOrdinal("CodBarraProduto"))
+                    m_Produto.CodBarras = Reader.GetValue(Reader.GetOrdinal("CodBarraProduto")).ToString()
                     ' Stored quantity starts at zero here. ValidaQtProduto then reads the real
                     ' value from the working table.
                     m_Produto.QtCarga = 0
@@ -610,7 +610,7 @@ Public Class clsGuia
     End Function
 #Region " Obter ID Pedido "
     ''' <summary>
-    ''' Inserts a header into PdaOPMaster and reads back the highest IdOp inside the same
+    ''' Inserts a header into PdaOPMaster and reads back this device's highest IdOp inside the same
     ''' transaction. m_PedidoID is zeroed first, so it stays 0 when any step fails and the
     ''' transaction is rolled back.
     ''' </summary>
@@ -656,7 +656,7 @@ Public Class clsGuia
         Dim ID As Integer
         If st Then
             Reader = Nothing
-            myCmd.CommandText = "SELECT MAX(IdOp) As Maximo FROM PdaOPMaster "
+            myCmd.CommandText = "SELECT MAX(IdOp) As Maximo FROM PdaOPMaster WHERE CodPdaOP = " & CVTextoSQL(m_PDACod)
             Try
                 Reader = myCmd.ExecuteReader()
             Catch SqlExcept As System.Data.SqlClient.SqlException
@@ -984,7 +984,7 @@ Public Class clsGuia
         Dim ID As Integer
         If st Then
             Reader = Nothing
-            myCmd.CommandText = "SELECT MAX(IdOp) As Maximo FROM PdaOPMaster "
+            myCmd.CommandText = "SELECT MAX(IdOp) As Maximo FROM PdaOPMaster WHERE CodPdaOP = " & CVTextoSQL(m_PDACod)
             Try
                 Reader = myCmd.ExecuteReader()
             Catch SqlExcept As System.Data.SqlClient.SqlException
@@ -1214,7 +1214,9 @@ Public Class clsGuia
             Reader = Nothing
             ' From here on, m_PedidoID is the IdPedido that the detail lines and the optional
             ' PdaOPMaster row refer to.
-            myCmd.CommandText = "SELECT MAX(IdPedido) As Maximo FROM PedidoMaster "
+            myCmd.CommandText = "SELECT MAX(IdPedido) As Maximo FROM PedidoMaster " & _
+                    " WHERE CodMaqPedido = " & CVTextoSQL("PC" & m_PDACod) & _
+                    " AND NumSeqPedido = " & m_PedidoID
             Try
                 Reader = myCmd.ExecuteReader()
             Catch SqlExcept As System.Data.SqlClient.SqlException
@@ -1447,6 +1449,7 @@ Public Class clsGuia
             End Try
 
 
+            If st Then
             Try
 
                 If Reader.Read Then
@@ -1471,6 +1474,7 @@ Public Class clsGuia
                 st = False
                 m_Message = DataExcept.Message
             End Try
+            End If
         End If
 
         ' The connection used for the working-table read is closed here. PesquisaProduto used and
