@@ -224,7 +224,7 @@ Public Class clsCompra
                     m_Ficha.Estado = CInt(Edr.GetValue(Edr.GetOrdinal("Facturado")))
                     m_Ficha.Processado = CInt(Edr.GetValue(Edr.GetOrdinal("JaProcDoc")))
                     m_Ficha.TipoDoc = CInt(Edr.GetValue(Edr.GetOrdinal("Operacao")))
-                    m_Ficha.Armazem = CStr(Edr.GetValue(Edr.GetOrdinal("CodArmazem")))
+                    m_Ficha.Armazem = Edr.GetValue(Edr.GetOrdinal("CodArmazem")).ToString
                     m_Ficha.Data = CStr(Edr.GetValue(Edr.GetOrdinal("DataEmiDocumento")))
                     m_Ficha.DocTexto = CStr(Edr.GetValue(Edr.GetOrdinal("TxtNumDocumento")))
                     ' Numero comes from the argument, not the row. The address fields are blanked
@@ -341,7 +341,7 @@ Public Class clsCompra
                     m_Produto.ID = CInt(Edr.GetValue(Edr.GetOrdinal("IdProduto")))
                     m_Produto.Codigo = CStr(Edr.GetValue(Edr.GetOrdinal("RefProduto")))
                     m_Produto.Designacao = CStr(Edr.GetValue(Edr.GetOrdinal("DescProduto")))
-                    m_Produto.CodBarras = CStr(Edr.GetValue(Edr.GetOrdinal("CodBarraProduto")))
+                    m_Produto.CodBarras = Edr.GetValue(Edr.GetOrdinal("CodBarraProduto")).ToString
                     ' Order quantities are zeroed so figures from the previous product never carry
                     ' over; ValidaQtEncProduto fills them in afterwards. QtIndicada and
                     ' QtEncClientes are left as they were.
@@ -416,9 +416,9 @@ Public Class clsCompra
             'Obter Nº Pedido
             Dim Resp As SqlDataReader = Nothing
             Dim mMaximo As Integer
-            ' The new ID is taken as the highest IdOp, read on the same connection and transaction
-            ' as the insert, so the uncommitted row is visible to the read.
-            cmd.CommandText = "SELECT MAX(IdOp) As Maximo FROM PdaOPMaster "
+            ' The new ID is taken as the highest IdOp of this terminal, read on the same connection
+            ' and transaction as the insert, so the uncommitted row is visible to the read.
+            cmd.CommandText = "SELECT MAX(IdOp) As Maximo FROM PdaOPMaster WHERE CodPdaOP = " & CVTextoSQL(m_PDACod)
             Try
                 Resp = cmd.ExecuteReader()
             Catch ex As SqlException
@@ -835,12 +835,16 @@ Fim:
             If status Then
                 Try
                     If Edr.Read Then
-                        ' If a value cannot be converted, for example a NULL in the summary, QtEnc
-                        ' and QtCarga fall back to 0 and the call still returns True.
+                        ' If a value cannot be converted, QtEnc and QtCarga fall back to 0 and the
+                        ' call still returns True. A NULL QtEncClientes reads as 0.
                         Try
                             m_Produto.QtEnc = CDec(Edr.GetValue(Edr.GetOrdinal("QtEnc")))
                             m_Produto.QtCarga = CDec(Edr.GetValue(Edr.GetOrdinal("QtCarga")))
-                            m_Produto.QtEncClientes = CDec(Edr.GetValue(Edr.GetOrdinal("QtEncClientes")))
+                            If Edr.IsDBNull(Edr.GetOrdinal("QtEncClientes")) Then
+                                m_Produto.QtEncClientes = 0
+                            Else
+                                m_Produto.QtEncClientes = CDec(Edr.GetValue(Edr.GetOrdinal("QtEncClientes")))
+                            End If
                         Catch ex As Exception
                             m_Produto.QtEnc = 0
                             m_Produto.QtCarga = 0

@@ -112,6 +112,20 @@ Public Class CompraTests
     End Sub
 
     <Fact>
+    Public Sub ProdutoSemQuantidadeEncomendadaPorClientesRecebidoDuasVezesFicaNumaLinha()
+        Using a As New Arranque(), ecr As New Ecra()
+            Dim f As frmCompra = Preparar(a)
+            a.Db.Executar("UPDATE Produto SET AcQtEncCliProduto = NULL WHERE IdProduto = 8")
+            Abrir(f, "100")
+            f.btOK.PerformClick()
+            Registar(f, "P8", "2")
+            Registar(f, "P8", "3")
+            Assert.Empty(ecr.Mensagens)
+            Assert.Equal(New String() {"1|8|5.000"}, a.Db.Linhas("SELECT NumLinOp, IdProduto, QtLinOP FROM PdaOpDetail").ToArray())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EncomendaDeOutroArmazemAbertaProcessadaOuDeOutroTipoNaoAbreRecolha()
         Using a As New Arranque(), ecr As New Ecra()
             Dim f As frmCompra = Preparar(a)
