@@ -83,6 +83,8 @@ Public Class frmCfg
                     MsgBox("DADOS GRAVADOS E LIGAÇÃO OPERACIONAL")
                 Catch ex As SqlClient.SqlException
                     MsgBox("DADOS GRAVADOS! VERIFIQUE LIGAÇÃO." & Chr(13) & ex.Message)
+                Finally
+                    cn.Dispose()
                 End Try
             End If
         End With
