@@ -121,6 +121,8 @@ Public Class frmCopia
 
             btOk.Enabled = True
 
+            MenuOk.Enabled = True
+
             RefInv.Focus()
 
         Else
@@ -136,6 +138,8 @@ Public Class frmCopia
             PanelExiste.BringToFront()
 
             btOk.Enabled = False
+
+            MenuOk.Enabled = False
 
             ' If the box was ticked, unticking it raises CheckStateChanged, which also keeps Ok
             ' disabled.
@@ -242,6 +246,7 @@ Openit:
             If MsgBox(Message & ", Volta a Tentar", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 GoTo Openit
             End If
+            sdfConnection.Close()
             Return False
 
         End Try
@@ -384,6 +389,7 @@ Openit:
         Catch ex As SqlClient.SqlException
 
             Message = "OPEN SQL:" & ex.Message
+            sdfConnection.Close()
             Return False
         End Try
 
@@ -404,6 +410,8 @@ Openit:
             iNReg = sdtCmd.ExecuteNonQuery()
         Catch ex As SqlException
             Message = "Contar Utilizadores: " & ex.Message
+            sdfConnection.Close()
+            sdtConnect.Close()
             Return False
         End Try
 
@@ -417,6 +425,8 @@ Openit:
             sdfCommand.ExecuteNonQuery()
         Catch ex As SqlCeException
             Message = "Eliminar Utilizadores:" & ex.Message
+            sdfConnection.Close()
+            sdtConnect.Close()
             Return False
         End Try
 
@@ -515,6 +525,7 @@ Openit:
         Catch ex As SqlClient.SqlException
 
             Message = "OPEN SQL:" & ex.Message
+            sdfConnection.Close()
             Return False
         End Try
 
@@ -579,6 +590,7 @@ Openit:
 
         sdtReader.Close()
         sdfConnection.Close()
+        sdtConnect.Close()
         ' Either a missing inventory or a failed insert ends the copy at this point.
         If Not bProcessa Then
             sdfConnection.Close()
@@ -615,6 +627,7 @@ Openit:
             sdfCommand.ExecuteNonQuery()
         Catch ex As SqlCeException
             Message = ex.Message
+            sdfConnection.Close()
             Return False
         End Try
         sdfConnection.Close()
@@ -1266,6 +1279,7 @@ Openit:
 
         ' In discard mode, Ok is usable only while the box is ticked.
         btOk.Enabled = chkLimpar.Checked
+        MenuOk.Enabled = chkLimpar.Checked
 
     End Sub
 

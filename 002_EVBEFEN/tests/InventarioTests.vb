@@ -121,6 +121,7 @@ Public Class InventarioTests
                 Arrancar(f)
                 Assert.True(f.PanelExiste.Visible)
                 Assert.False(f.btOk.Enabled)
+                Assert.False(f.MenuOk.Enabled)
                 f.chkLimpar.CheckState = CheckState.Checked ' what a tap sets (Mono raises CheckStateChanged only from it)
                 f.btOk.PerformClick()
                 Assert.True(f.PanelFiltro.Visible)
