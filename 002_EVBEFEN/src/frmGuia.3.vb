@@ -197,6 +197,7 @@ trataErro:
         ' With bOnlyData the call stops here, so only the date and time boxes are refreshed and
         ' ListExp is left as it was.
         If bOnlyData Then
+            ligaProtheus.Close()
             Return True
         End If
 
