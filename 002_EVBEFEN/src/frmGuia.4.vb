@@ -379,7 +379,11 @@ Partial Public Class frmGuia
         'create a dataset
         DSData = New DataSet
         'fill the dataset 
-        DS.Fill(DSData)
+        Try
+            DS.Fill(DSData)
+        Finally
+            ConnectionX.Close()
+        End Try
         'liga os dados ao Grid
         Painel04.Visible = True
         Painel02.Visible = False
@@ -515,7 +519,7 @@ Partial Public Class frmGuia
         myIndex = GridCarga.CurrentRowIndex
         ' An empty table makes Count - 1 equal -1, so even index 0 fails this test and the no-line
         ' message is shown.
-        If myIndex <= DSData.Tables("LISTA").Rows.Count - 1 Then
+        If myIndex >= 0 AndAlso myIndex <= DSData.Tables("LISTA").Rows.Count - 1 Then
             If MsgBox("Confirma", 4, "Eliminar Linha") = vbYes Then
                 myKey = DSData.Tables("LISTA").Rows(myIndex).Item("ID")
                 With myDoc
