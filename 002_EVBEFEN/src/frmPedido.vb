@@ -830,6 +830,8 @@ Public Class frmPedido
             ' Any failure while connecting or picking is shown as a message, and the purchase
             ' fields are left as they were.
             MsgBox("Ligar dados:" & ex.Message)
+        Finally
+            CnlDoc.Dispose()
         End Try
 
     End Sub
