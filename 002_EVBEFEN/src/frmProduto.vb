@@ -5,7 +5,7 @@ Imports EVBEFEN.Aplicacao.ClsConfig
 Imports EVBEFEN.Cyraren.Rotinas.ModBase
 
 ''' <summary>
-''' Looks up one product by reference or barcode, limited to the warehouse code typed in EcrArm,
+''' Looks up one product by reference or barcode, with its stock in the warehouse typed in EcrArm,
 ''' shows it across three tabs, and lets users with the price permission rewrite the four selling
 ''' prices and their VAT-included flags. Load applies the permissions and clears the card; Enter or
 ''' Ok in the code box runs PesquisaProduto, which opens its own connection, fills the controls from
@@ -196,7 +196,7 @@ Public Class frmProduto
         bEnableEventChange = False
         Me.btGravar.Enabled = False
 
-        ' The LEFT JOINs keep a product that has no ArmProd row, giving one row with ComArmazem 0
+        ' The LEFT JOIN keeps a product that has no ArmProd row for @Armazem, giving one row with ComArmazem 0
         ' and QtArm 0. Otherwise only rows for @Armazem pass. A barcode match needs a non-empty
         ' barcode, so an empty code never matches products with a blank barcode. The code reads
         ' only the first row, and there is no ORDER BY.
@@ -207,12 +207,11 @@ Public Class frmProduto
                 & " CASE WHEN ISNULL(A.IdArmazem,0) =0 THEN 0 ELSE 1 END AS ComArmazem, " _
                 & " ISNULL(Ap.QtStockProduto,0) AS QtArm " _
                 & " FROM Produto AS P " _
-                & " LEFT JOIN ArmProd AS AP ON P.IdProduto = AP.IdProduto " _
-                & " LEFT JOIN Armazem AS A ON AP.IdArmazem = A.IdArmazem  " _
+                & " LEFT JOIN (ArmProd AS AP INNER JOIN Armazem AS A ON AP.IdArmazem = A.IdArmazem " _
+                & " AND A.CodArmazem = @Armazem) ON P.IdProduto = AP.IdProduto " _
                 & " WHERE ( P.Refproduto = @Codigo" _
                 & " OR ( P.CodBarraProduto = @Codigo" _
-                    & " AND Len(P.CodBarraProduto) > 0) )  AND ( ISNULL(A.CodArmazem,'') = '' " _
-                & " OR A.CodArmazem = @Armazem) "
+                    & " AND Len(P.CodBarraProduto) > 0) ) "
 
         Dim cmd As SqlCommand
         Dim dtr As SqlDataReader = Nothing
@@ -248,7 +247,7 @@ Public Class frmProduto
             With dtr
                 sCodigo = .GetValue(.GetOrdinal("RefProduto"))
                 sDesig = .GetValue(.GetOrdinal("DescProduto"))
-                sBarras = .GetValue(.GetOrdinal("CodBarraProduto"))
+                sBarras = .GetValue(.GetOrdinal("CodBarraProduto")).ToString()
                 Qt = .GetValue(.GetOrdinal("QtStockProduto"))
                 QtS = .GetValue(.GetOrdinal("QtArm"))
 

@@ -83,4 +83,20 @@ Public Class ProdutoTests
             Assert.False(f.PagPvp.Enabled)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ProdutoSemCodigoDeBarrasComStockSoNoutroArmazemExiste()
+        Using a As New Arranque(), ecr As New Ecra()
+            Dim f As frmProduto = Preparar(a, PermissoesUser.auserPROD_FICHA)
+            a.Db.Executar("INSERT INTO Produto (IdProduto, RefProduto, DescProduto, CodBarraProduto, QtStockProduto, PvpProduto, Pvp1Produto, Pvp2Produto, Pvp3Produto, PVPIVAInc, PVPIVAInc1, PVPIVAInc2, PVPIVAInc3, PucProduto, PMCProduto) " &
+                          "VALUES (8, 'P8', 'Anilha', NULL, 5, 1, 1, 1, 1, 0, 0, 0, 0, 0.5, 0.5)")
+            a.Db.Executar("INSERT INTO ArmProd (IdProduto, IdArmazem, QtStockProduto) VALUES (8, 1, 5)")
+            f.EcrCodigo.Text = "P8"
+            f.btOk.PerformClick()
+            Assert.Empty(ecr.Mensagens)
+            Assert.Equal("Anilha", f.lbDescricao.Text)
+            Assert.Equal("Cód.Barras: ", f.lbCodigo.Text)
+            Assert.Equal("S/Info Armazem.", f.lbQtArm.Text)
+        End Using
+    End Sub
 End Class
