@@ -609,7 +609,7 @@ Public Class clsPedido
                     m_Produto.ID = rs.GetValue(rs.GetOrdinal("IdProduto"))
                     m_Produto.Codigo = rs.GetValue(rs.GetOrdinal("RefProduto"))
                     m_Produto.Designacao = rs.GetValue(rs.GetOrdinal("DescProduto"))
-                    m_Produto.BarCode = rs.GetValue(rs.GetOrdinal("CodBarraProduto"))
+                    m_Produto.BarCode = rs.GetValue(rs.GetOrdinal("CodBarraProduto")).ToString()
                     ' Serial number and model are cleared because they belong to the request, not
                     ' the catalogue row, and must be entered again for each product found.
                     m_Produto.NSerie = ""
