@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports System.Windows.Forms
 
 ''' <summary>
-''' frmFactura's two lists over the device's work tables (J13): the texts grid, whose ticks go to
+''' frmFactura's two lists over the device's work tables: the texts grid, whose ticks go to
 ''' EncTx and from there into the closed order, and the Conferir list of ordered against loaded
 ''' quantities per product, from which a product is picked back into the product field.
 ''' </summary>

@@ -3,8 +3,8 @@ Imports System.Windows.Forms
 Imports EVBEFEN.Aplicacao
 
 ''' <summary>
-''' Jobs that frmSelEnc (customer order loading, J13) and frmSelCmp/frmFinal (assistance request,
-''' J16) complete, against the SQL Server stand-in. Modal dialogs (frmValor, frmSelCmp, frmFinal,
+''' Jobs that frmSelEnc (customer order loading) and frmSelCmp/frmFinal (assistance request)
+''' complete, against the SQL Server stand-in. Modal dialogs (frmValor, frmSelCmp, frmFinal,
 ''' message boxes) are answered by Ecra from a timer that runs inside their modal loop.
 ''' </summary>
 Public Class SelFormsTests
