@@ -94,7 +94,7 @@ Public Class frmCompra
     ''' Painel01's bounds onto the other three stacks them in one spot, so switching screens from
     ''' here on is only a matter of changing Visible.
     ''' </summary>
-    Private Sub frmFactura_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmCompra_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' ===============================================================================
         ' Ecra principal
         ' ===============================================================================
@@ -154,7 +154,7 @@ Public Class frmCompra
     ''' Also turns the input panel off when the form closes without going through ExitForm, for
     ''' example the Close call in the Load handler.
     ''' </summary>
-    Private Sub frmFactura_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Closed
+    Private Sub frmCompra_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Closed
         Me.InputPanel1.Enabled = False
     End Sub
 #End Region
@@ -184,7 +184,7 @@ Public Class frmCompra
     ''' ValidarDocumento passes again. This includes the return to this screen after a successful
     ''' save.
     ''' </summary>
-    Private Sub EcrEntidade_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles EcrNumero.GotFocus
+    Private Sub EcrNumero_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles EcrNumero.GotFocus
         ' =====================================================================================
         ' Coloca lista de tudo em standby...e seleciona o Documento
         ' =====================================================================================
@@ -204,7 +204,7 @@ Public Class frmCompra
     ''' Enter or Down validates the number, Escape leaves and Delete clears the field. Each handled
     ''' key sets e.Handled so the text box does no further processing of it.
     ''' </summary>
-    Private Sub EcrEntidade_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrNumero.KeyDown
+    Private Sub EcrNumero_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrNumero.KeyDown
         ' ==========================================================================================
         ' Percorrer o strGrid de documentos
         ' ==========================================================================================

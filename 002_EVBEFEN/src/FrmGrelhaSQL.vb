@@ -26,7 +26,7 @@ Public Class FrmGrelhaSQL
 
     End Sub
 
-    Private Sub FrmEdit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmGrelhaSQL_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Grid1 As Column
         ' The control properties are passed as arguments; VB copies values back into properties
         ' only for parameters declared ByRef.
@@ -84,11 +84,11 @@ Public Class FrmGrelhaSQL
     ''' <summary>
     ''' The grid and controls are saved before the form closes.
     ''' </summary>
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GoMenuSave.Click
+    Private Sub GoMenuSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GoMenuSave.Click
         m_Grelha.AplicarConfiguracoes(SmartGrid1, UpDnColFx.Value, UpDnHd.Value, UpDnLin.Value, UpDnLt.Value, ChkCabLin.Checked, ChkSel.Checked, Button3.BackColor, Button3.ForeColor, Button5.BackColor, Button5.ForeColor, Button7.BackColor, Button7.ForeColor, Button9.BackColor, Button9.ForeColor)
         ExitForm(True)
     End Sub
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles goMenuCancel.Click
+    Private Sub goMenuCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles goMenuCancel.Click
         ExitForm(False)
     End Sub
     Private Sub ExitForm(ByVal Cancel As Boolean)

@@ -39,7 +39,7 @@ Public Class frmListaCfg
     ''' placeholder items. With no lines the list, bar and button are hidden but the Seleccionar
     ''' menu item remains, and selecting then stores SelectedIndex + 1.
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmListaCfg_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim i As Integer
 
         If Me.Lista.NumeroLinhas > 0 Then

@@ -699,7 +699,7 @@ Public Class frmFactura
         End With
     End Sub
 
-    Private Sub EcrMes_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles EcrVol.GotFocus, EcrExp.GotFocus
+    Private Sub EcrVol_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles EcrVol.GotFocus, EcrExp.GotFocus
         Dim x As TextBox = CType(sender, TextBox)
         SelTodoCampo(x)
     End Sub
@@ -725,7 +725,7 @@ Public Class frmFactura
     ''' <summary>
     ''' Accepts only the digits 0-9 (codes 48-57) and backspace (8).
     ''' </summary>
-    Private Sub EcrMes_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles EcrVol.KeyPress, EcrExp.KeyPress
+    Private Sub EcrVol_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles EcrVol.KeyPress, EcrExp.KeyPress
         If Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57 Then
             If Asc(e.KeyChar) <> 8 Then
                 e.Handled = True
@@ -1113,7 +1113,7 @@ Public Class frmFactura
         End If
     End Sub
 
-    Private Sub chkPend_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkTudo.CheckStateChanged
+    Private Sub chkTudo_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkTudo.CheckStateChanged
         ' Ver Tudo reloads the list with or without the HAVING filter.
         AbrirConferirCarga()
     End Sub
@@ -1122,7 +1122,7 @@ Public Class frmFactura
     ''' Handles Btn_Enc (Carregar). Orders are picked in frmSelEnc against myDoc, and then
     ''' ValidarProduto reruns to refresh the quantities shown.
     ''' </summary>
-    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Btn_Enc.Click
+    Private Sub Btn_Enc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Btn_Enc.Click
         ProcurarEncomendas()
         ValidarProduto()
     End Sub
@@ -1169,7 +1169,7 @@ Public Class frmFactura
         End If
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' This is the Textos button on the final screen, so the texts screen will return to
         ' Painel03.
         bDirectoTextos = True

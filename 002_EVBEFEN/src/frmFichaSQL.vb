@@ -20,7 +20,7 @@ Public Class frmFichaSQL
     ''' The form stays hidden while CarregarFicha fills eView. Then lblFont's hidden 7-point font is
     ''' applied to every item's label and text.
     ''' </summary>
-    Private Sub frmFicha_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmFichaSQL_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim i As Integer
         Cursor.Current = Cursors.WaitCursor

@@ -43,7 +43,7 @@ Partial Public Class frmGuia
     ''' Any runtime error in the load sequence jumps to trataErro, which only shows the message, so
     ''' the form stays open in whatever state it had reached.
     ''' </summary>
-    Private Sub frmFactura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmGuia_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo trataErro
 
 

@@ -76,7 +76,7 @@ Public Class frmPedido
     ''' Sets up the wizard: only panel 1 visible, the solution list filled, and every panel moved
     ''' onto panel 1's bounds.
     ''' </summary>
-    Private Sub frmFactura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmPedido_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Painel01.Visible = True
         Painel02.Visible = False

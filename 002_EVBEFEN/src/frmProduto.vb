@@ -98,11 +98,11 @@ Public Class frmProduto
     End Sub
 
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btOk.Click
+    Private Sub btOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btOk.Click
         PesquisaProduto()
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btExit.Click
+    Private Sub btExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btExit.Click
         ExitForm()
     End Sub
 
@@ -117,7 +117,7 @@ Public Class frmProduto
     ''' EcrOutro is a tiny focus stop shown after a search: Enter, Up, Down or Tab go back to the
     ''' code box, which clears the card, Escape closes the form, and Right moves to the exit stop.
     ''' </summary>
-    Private Sub EcrBack_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrOutro.KeyDown
+    Private Sub EcrOutro_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrOutro.KeyDown
         If (e.KeyCode = Keys.Enter) Or (e.KeyCode = Keys.Down) Or (e.KeyCode = Keys.Up) _
             Or (e.KeyCode = Keys.Tab) Then
             Me.EcrCodigo.Focus()
@@ -356,11 +356,11 @@ Exit_Function:
     ''' <summary>
     ''' The maroon panel behind the box marks which focus stop is active.
     ''' </summary>
-    Private Sub EcrBack_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles EcrOutro.GotFocus
+    Private Sub EcrOutro_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles EcrOutro.GotFocus
         Me.PanOutro.Visible = True
     End Sub
 
-    Private Sub EcrBack_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles EcrOutro.LostFocus
+    Private Sub EcrOutro_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles EcrOutro.LostFocus
         Me.PanOutro.Visible = False
     End Sub
 
@@ -484,7 +484,7 @@ Exit_Function:
     ''' one, backspace (8) passes, and every other key is dropped; with "12,5" shown, a second comma
     ''' is rejected.
     ''' </summary>
-    Private Sub EcrPUC_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles EcrPvp.KeyPress, _
+    Private Sub EcrPvp_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles EcrPvp.KeyPress, _
                                                                                                EcrPvp1.KeyPress, _
                                                                                                EcrPvp2.KeyPress, _
                                                                                                EcrPvp3.KeyPress
