@@ -132,20 +132,20 @@ Public Class ClsExport
     ''' </summary>
     Public Function InfoInventario() As Boolean
 
-        Dim vb As Boolean
+        Dim bOk As Boolean
 
-        Dim Conn As New SqlCeConnection(m_sConnStr)
+        Dim ConnLocal As New SqlCeConnection(m_sConnStr)
 
         Try
-            Conn.Open()
-            vb = True
+            ConnLocal.Open()
+            bOk = True
         Catch er As SqlCeException
-            vb = False
+            bOk = False
             m_Message = er.Message
         End Try
-        If vb Then
+        If bOk Then
 
-            Dim Comm As New SqlCeCommand("SELECT * FROM InvMaster", Conn)
+            Dim Comm As New SqlCeCommand("SELECT * FROM InvMaster", ConnLocal)
 
             Try
                 Dim r As SqlCeDataReader
@@ -153,22 +153,22 @@ Public Class ClsExport
                 ' Only the first row is used; an empty table gives False and leaves Message
                 ' unchanged.
                 If Not r.Read Then
-                    vb = False
+                    bOk = False
                 Else
                     m_Inventario = r.GetString(r.GetOrdinal("CodInv")) + " - " + r.GetString(r.GetOrdinal("DescInv"))
-                    vb = True
+                    bOk = True
                 End If
                 r.Close()
             Catch er As SqlCeException
-                vb = False
+                bOk = False
                 m_Message = er.Message
             End Try
 
-            Conn.Close()
+            ConnLocal.Close()
         End If
 
-        m_Status = vb
-        InfoInventario = vb
+        m_Status = bOk
+        InfoInventario = bOk
 
     End Function
 
@@ -185,11 +185,11 @@ Public Class ClsExport
         Dim sTabela As String
         Dim sConnLocal As String
 
-        Dim sNumInv As String
+        Dim sCodPDA As String
 
         sConnLocal = m_sConnStr
 
-        sNumInv = Me.m_CodPDA
+        sCodPDA = Me.m_CodPDA
 
         ' Valida a ligação ao sistema central
         If Me.Status = False Then
@@ -387,7 +387,7 @@ Public Class ClsExport
                             ComandoServidor.Connection = Conn
                             ComandoServidor.CommandText = sSql
                             ComandoServidor.Parameters.Clear()
-                            ComandoServidor.Parameters.AddWithValue("@CodPDA", sNumInv)
+                            ComandoServidor.Parameters.AddWithValue("@CodPDA", sCodPDA)
                             ComandoServidor.Parameters.AddWithValue("@RefProduto", Ref)
                             ComandoServidor.Parameters.AddWithValue("@LocalPDA", Local)
                             ComandoServidor.ExecuteNonQuery()

@@ -501,10 +501,10 @@ Public Class clsFactura
             ' the serial-number marker.
             Dim L1, LA, I1, I2, I3 As Integer
             Dim QT As Decimal
-            Dim SqlIns, SqlNS As String
+            Dim SqlIns, NSerie As String
             I3 = 0
             I1 = -1 : L1 = -1 : LA = -1 : I2 = 0 : QT = 0
-            SqlNS = ""
+            NSerie = ""
             ' The INSERT texts are collected first and run only after the reader closes. While a
             ' SqlDataReader is open, its connection cannot execute other commands.
             Dim LinhasCtr As New ArrayList
@@ -533,7 +533,7 @@ Public Class clsFactura
                     ' All rows of one document line repeat the same EncPDA values, so the product
                     ' and quantity from its first row are the ones written.
                     I2 = CInt(MyReader.GetValue(MyReader.GetOrdinal("IdProduto")).ToString())
-                    SqlNS = MyReader.GetValue(MyReader.GetOrdinal("NSerie")).ToString()
+                    NSerie = MyReader.GetValue(MyReader.GetOrdinal("NSerie")).ToString()
                     QT = CDec(MyReader.GetValue(MyReader.GetOrdinal("QtCarga")).ToString())
                     '1.Se nova linha de documento, incrementar NumLin
                     If L1 <> I1 Then
@@ -562,7 +562,7 @@ Public Class clsFactura
                             " IdOp, IdLinhaDoc, IdProduto, NS " & _
                             ")VALUES ( " & _
                             m_PedidoID.ToString() & ", " & L1.ToString() & ", " & _
-                            I2.ToString() & ", " & CVTextoSQL(SqlNS) & " )"
+                            I2.ToString() & ", " & CVTextoSQL(NSerie) & " )"
                         'Guardar o comando na lista
                         NSCtr.Add(SqlIns)
                     End If

@@ -1048,7 +1048,7 @@ Public Class frmFactura
         Dim [cChar] As Char
         Dim cEcr As TextBox
 
-        bPonto = IIf(2.2.ToString("0.0") = "2.2", True, False)
+        bPonto = 2.2.ToString("0.0") = "2.2"
         [cChar] = IIf(bPonto, ".", ",")
         cEcr = CType(sender, TextBox)
 

@@ -453,14 +453,14 @@ Exit_Function:
                                                                                     EcrPvp3.GotFocus
         ' True when the current culture uses a point as its decimal separator, judged by how 2.2
         ' is formatted with "0.0".
-        Dim p2 As Boolean = IIf(2.2.ToString("0.0") = "2.2", True, False)
+        Dim bPonto As Boolean = 2.2.ToString("0.0") = "2.2"
 
         Dim ecr As TextBox = sender
         Me.bEditarON = False
         ' Removes the group separator, the opposite character to the decimal one, so a
         ' comma-decimal culture turns "1.234,50" into "1234,50" for editing; bEditarON is off so
         ' this reformat does not count as an edit.
-        ecr.Text = ecr.Text.Replace(IIf(p2, ",", ".").ToString, "")
+        ecr.Text = ecr.Text.Replace(IIf(bPonto, ",", ".").ToString, "")
         Me.bEditarON = True
 
     End Sub
@@ -490,17 +490,17 @@ Exit_Function:
                                                                                                EcrPvp3.KeyPress
 
 
-        Dim p2 As Boolean = IIf(2.2.ToString("0.0") = "2.2", True, False)
-        Dim vt As Char
+        Dim bPonto As Boolean = 2.2.ToString("0.0") = "2.2"
+        Dim cSeparador As Char
 
         ' ponto ou vígula conforme a regiao ligada
-        vt = IIf(p2, ".", ",")
+        cSeparador = IIf(bPonto, ".", ",")
 
         Dim ecr As TextBox = sender
 
         If (Asc(e.KeyChar)) < 48 Or (Asc(e.KeyChar) > 57) Then
-            If (e.KeyChar = vt) Then
-                If ecr.Text.IndexOf(vt) >= 0 Then e.Handled = True
+            If (e.KeyChar = cSeparador) Then
+                If ecr.Text.IndexOf(cSeparador) >= 0 Then e.Handled = True
             Else
                 If Asc(e.KeyChar) <> 8 Then
                     e.Handled = True

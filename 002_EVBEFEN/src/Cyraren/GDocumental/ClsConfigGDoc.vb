@@ -432,7 +432,7 @@ Public Class clsConfigGDoc
     ''' mvarMensagem set, before any transaction exists.
     ''' </summary>
     Public Function SaveConfig(ByVal ConnectString As String, ByVal CodigoUser As String) As Boolean
-        Dim bCikle, bOk As Boolean
+        Dim bRepetir, bOk As Boolean
         Dim oComm As SqlClient.SqlCommand
         Dim sSql As String
         Dim nAffected As Integer
@@ -453,12 +453,12 @@ Public Class clsConfigGDoc
             .Transaction = Trans
         End With
         mvarErro = 0
-        bCikle = True
+        bRepetir = True
         ' This loop makes sure a ConfigBase row exists. On an empty table, the UPDATE touches 0
         ' rows, so the INSERT adds IdConf 1 and the loop repeats; the second UPDATE touches 1 row,
         ' and the Else branch ends the loop with bOk True. When a row already exists, the first
         ' pass ends the loop at once.
-        While bCikle
+        While bRepetir
             'tenta fazer um update que não faz nada
             'se não conseguir dá erro
             sSql = "UPDATE " & CfgTab.ConfigBase & " SET IdConf = IdConf "
@@ -468,18 +468,18 @@ Public Class clsConfigGDoc
                     .CommandText = sSql
                     nAffected = oComm.ExecuteNonQuery()
                 End With
-                bCikle = True
+                bRepetir = True
                 bOk = True
             Catch oFDB As SqlException
                 nAffected = 0
-                bCikle = False
+                bRepetir = False
                 bOk = False
                 mvarErro = -2
                 mvarMensagem = "Erro ao gravar linha de configuração" & oFDB.Message
             End Try
             ' nAffected is 0 here only when the UPDATE found no rows, because the catch above also
-            ' sets bCikle False and so skips this branch.
-            If nAffected = 0 And bCikle Then
+            ' sets bRepetir False and so skips this branch.
+            If nAffected = 0 And bRepetir Then
                 'neste caso não existe a linha de entrada
                 sSql = "INSERT INTO " & CfgTab.ConfigBase & " ( IdConf ) VALUES (1) "
                 Try
@@ -488,14 +488,14 @@ Public Class clsConfigGDoc
                         .CommandText = sSql
                         nAffected = oComm.ExecuteNonQuery()
                     End With
-                    bCikle = True
+                    bRepetir = True
                 Catch oFDB As SqlException
                     bOk = False
-                    bCikle = False
+                    bRepetir = False
                     mvarMensagem = "Erro a inserir linha no ConfigBase: " & oFDB.Message
                 End Try
             Else
-                bCikle = False
+                bRepetir = False
             End If
         End While
 
@@ -757,9 +757,9 @@ Public Class clsConfigGDoc
     Private Function EscreveCamposAddicionais(ByVal oConn As SqlClient.SqlConnection, ByVal Trans As SqlClient.SqlTransaction, ByVal Codigouser As String) As Boolean
         Dim oComm As SqlClient.SqlCommand
         Dim bOk As Boolean
-        Dim sDept, sComum, sSql, sVariavel As String
+        Dim sInsert, sComum, sSql, sVariavel As String
         sVariavel = ""
-        sDept = ""
+        sInsert = ""
         sSql = ""
         sComum = ""
 
@@ -779,37 +779,37 @@ Public Class clsConfigGDoc
         End Try
         'gravar com uma deteminada ordem nos SQL para garantir que os novos campos forum criados correctamente
         'isto é sobretudo util quando da transição de bases de dados
-        sDept = "INSERT INTO " & CfgTab.ConfigParam & " (FieldCFG, ValueCFG, RegistoCFG, UserCFG)  VALUES ("
+        sInsert = "INSERT INTO " & CfgTab.ConfigParam & " (FieldCFG, ValueCFG, RegistoCFG, UserCFG)  VALUES ("
         ' sComum closes every INSERT with the same date and user values, so all rows written in
         ' one save share them.
         sComum = ", " & CVDataTextoSQL(Today) & ", " & CVTextoSQL(Codigouser) & ")"
         ' Folders are split at 50 characters: a 120-character path becomes 50 characters in DIR_I1
         ' and 70 in DIR_I2, while a path of 50 or fewer leaves DIR_I2 empty.
         sVariavel = "'DIR_I1'," & CVTextoSQL(Left(mvarDirImagens, 50)) & ""
-        sSql = sDept & sVariavel & sComum
+        sSql = sInsert & sVariavel & sComum
         sVariavel = "'DIR_I2'," & CVTextoSQL(Mid(mvarDirImagens, 51)) & ""
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'DIR_F1'," & CVTextoSQL(Left(mvarDirFiles, 50)) & ""
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'DIR_F2'," & CVTextoSQL(Mid(mvarDirFiles, 51)) & ""
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         ' Flags are saved as "1" or "0", the only form that the Val(...) = 1 test in
         ' LoadCamposAdicionais reads as True.
         sVariavel = "'MCOD_0'," & CVTextoSQL(IIf(mvarMostraCodigo(0), "1", "0").ToString()) & ""
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'MCOD_1'," & CVTextoSQL(IIf(mvarMostraCodigo(1), "1", "0").ToString()) & ""
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'MCOD_2'," & CVTextoSQL(IIf(mvarMostraCodigo(2), "1", "0").ToString()) & ""
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'ZIP'," & CVTextoSQL(IIf(mvarCompactar, "1", "0").ToString()) & ""
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'TMP'," & CVTextoLeftSQL(mvarPastaTmp, 20) & ""
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         ' Saved as text here and read back with CInt by LoadCamposAdicionais.
         sVariavel = "'PERMI'," & CVTextoLeftSQL(mvarAutorizacao, 20) & ""
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'DELO'," & CVTextoSQL(IIf(mvarEliminar, "1", "0").ToString()) & ""
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         Try
             oComm.CommandText = sSql
             oComm.ExecuteNonQuery()
@@ -827,7 +827,7 @@ Public Class clsConfigGDoc
     Private Function EscreveCamposBIG(ByVal oConn As SqlClient.SqlConnection, ByVal Trans As SqlClient.SqlTransaction, ByVal CodigoUser As String) As Boolean
         Dim oComm As SqlClient.SqlCommand
         Dim bOk As Boolean
-        Dim sDept, sComum, sSql, sVariavel As String
+        Dim sInsert, sComum, sSql, sVariavel As String
         bOk = True
         oComm = oConn.CreateCommand
         With oComm
@@ -842,32 +842,32 @@ Public Class clsConfigGDoc
             mvarMensagem = "Erro ao remover linhas de ConfigBIG:" & oErr.Message
             Return False
         End Try
-        sDept = "INSERT INTO " & CfgTab.ConfigBIG & " (FieldCFG, ValueCFG, RegistoCFG, UserCFG)  VALUES ("
+        sInsert = "INSERT INTO " & CfgTab.ConfigBIG & " (FieldCFG, ValueCFG, RegistoCFG, UserCFG)  VALUES ("
         sComum = ", " & CVDataTextoSQL(Today) & ", " & CVTextoSQL(CodigoUser) & ")"
 
         ' Names are zero-padded from P001 to P010; the loader strips the P and converts the rest,
         ' so "P010" maps back to index 10. The length 500 matches the nvarchar(500) ValueCFG
         ' column that CriarTabelaConfigBig creates.
         sVariavel = "'P001', " & CVTextoLeftSQL(Me.ParametroBIG(1), 500)
-        sSql = sDept & sVariavel & sComum
+        sSql = sInsert & sVariavel & sComum
         sVariavel = "'P002', " & CVTextoLeftSQL(Me.ParametroBIG(2), 500)
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'P003', " & CVTextoLeftSQL(Me.ParametroBIG(3), 500)
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'P004', " & CVTextoLeftSQL(Me.ParametroBIG(4), 500)
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'P005', " & CVTextoLeftSQL(Me.ParametroBIG(5), 500)
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'P006', " & CVTextoLeftSQL(Me.ParametroBIG(6), 500)
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'P007', " & CVTextoLeftSQL(Me.ParametroBIG(7), 500)
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'P008', " & CVTextoLeftSQL(Me.ParametroBIG(8), 500)
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'P009', " & CVTextoLeftSQL(Me.ParametroBIG(9), 500)
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
         sVariavel = "'P010', " & CVTextoLeftSQL(Me.ParametroBIG(10), 500)
-        sSql = sSql & ";" & vbCr & sDept & sVariavel & sComum
+        sSql = sSql & ";" & vbCr & sInsert & sVariavel & sComum
 
         Try
             oComm.CommandText = sSql

@@ -358,7 +358,7 @@ Public Class clsUserGDoc
         Dim Sql As String
         Dim Nregs As Integer
         Dim scn As SqlConnection
-        Dim rCount As SqlCommand
+        Dim oCmd As SqlCommand
         Dim Ex As SqlException
 
         ' The margins are placed into the SQL text through ConverteNumeroSQL, and only the user
@@ -377,8 +377,8 @@ Public Class clsUserGDoc
             ' Set True as soon as Open succeeds, so in the Catch block it shows whether the
             ' connection is open and needs to be closed.
             SaveConfigUsr = True
-            rCount = scn.CreateCommand
-            With rCount
+            oCmd = scn.CreateCommand
+            With oCmd
                 .CommandText = Sql
                 .CommandTimeout = objConn.TempoConn
                 .Connection = scn

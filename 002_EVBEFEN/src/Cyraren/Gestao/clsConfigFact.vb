@@ -2183,7 +2183,7 @@ Public Class clsConfigFact
     Dim Resultado As Boolean = False
     Dim Ok As Boolean = True
     Dim SaveDB As SqlCommand
-    Dim Shiva1, Shiva2, Shiva3, IncPvp, Obseg, CtrPvpMin, CtrMargMin, TemArm, ReservaData, LetraCliente, RefForn As Short
+    Dim CalcIva, AutoEncCli, AutoEncForn, CtrImp, LimCredito, ExistNeg, GestStock, TemArm, ReservaData, LetraCliente, RefForn As Short
     Dim sSQL As String
     Dim Linhas As Integer
 
@@ -2207,21 +2207,21 @@ Public Class clsConfigFact
     mvarErro = 0
 
     If mvarCalculoIvaFinal Then
-      Shiva1 = 1
+      CalcIva = 1
     Else
-      Shiva1 = 0
+      CalcIva = 0
     End If
 
     If mvarAutoEncCliente Then
-      Shiva2 = 1
+      AutoEncCli = 1
     Else
-      Shiva2 = 0
+      AutoEncCli = 0
     End If
 
     If mvarAutoEncFornecedor Then
-      Shiva3 = 1
+      AutoEncForn = 1
     Else
-      Shiva3 = 0
+      AutoEncForn = 0
     End If
 
     If mvarTemArmazens Then
@@ -2231,24 +2231,21 @@ Public Class clsConfigFact
     End If
 
     If mvarUsaLimiteCredito Then
-      Obseg = 1
+      LimCredito = 1
     Else
-      Obseg = 0
+      LimCredito = 0
     End If
 
-    ' The local names do not follow their contents: CtrPvpMin carries ExistenciaNegativa to
-    ' ExistNegativa, CtrMargMin carries GestaoStock to GestaoStock, and IncPvp carries CtrPrint to
-    ' CtrPrint. The Shiva variables carry CalculoIvaFinal and the two AutoEnc flags.
     If mvarExistenciaNegativa Then
-      CtrPvpMin = 1
+      ExistNeg = 1
     Else
-      CtrPvpMin = 0
+      ExistNeg = 0
     End If
 
     If mvarGestaoStock Then
-      CtrMargMin = 1
+      GestStock = 1
     Else
-      CtrMargMin = 0
+      GestStock = 0
     End If
 
     If mvarRefFornecedor Then
@@ -2259,9 +2256,9 @@ Public Class clsConfigFact
 
 
     If mvarCtrPrint Then
-      IncPvp = 1
+      CtrImp = 1
     Else
-      IncPvp = 0
+      CtrImp = 0
     End If
 
     If mvarReservaData Then
@@ -2305,9 +2302,9 @@ Public Class clsConfigFact
              ", FormatoVendasEsc = " & CVTextoSQL(mvarVendasEscudos) & _
              ", FormatoVendasEuro = " & CVTextoSQL(mvarVendasEuros) & _
              ", FormatoVendasOutras = " & CVTextoSQL(mvarVendasOutras) & _
-             ", AutoEncCliente = " & ConverteNumeroSQL(Shiva2) & _
-             ", AutoEncFornecedor = " & ConverteNumeroSQL(Shiva3) & _
-             ", CalcIvaFinal = " & ConverteNumeroSQL(Shiva1) & _
+             ", AutoEncCliente = " & ConverteNumeroSQL(AutoEncCli) & _
+             ", AutoEncFornecedor = " & ConverteNumeroSQL(AutoEncForn) & _
+             ", CalcIvaFinal = " & ConverteNumeroSQL(CalcIva) & _
              ", TemArmazens = " & ConverteNumeroSQL(TemArm)
 
       ' Only the GestaoComercial and Assistencia applications write the credit, stock, accounting
@@ -2321,13 +2318,13 @@ Public Class clsConfigFact
              ", IncIvaPvp3 = " & ConverteNumeroSQL(mvarIncIvaPvp3) & _
              ", LimiteCredito = " & ConverteNumeroSQL(mvarLimiteCredito) & _
              ", NDiasCredito = " & ConverteNumeroSQL(mvarMaxDiasCredito) & _
-             ", ExistNegativa = " & ConverteNumeroSQL(CtrPvpMin) & _
-             ", GestaoStock = " & ConverteNumeroSQL(CtrMargMin) & _
-             ", UsaLimiteCredito = " & ConverteNumeroSQL(Obseg) & _
+             ", ExistNegativa = " & ConverteNumeroSQL(ExistNeg) & _
+             ", GestaoStock = " & ConverteNumeroSQL(GestStock) & _
+             ", UsaLimiteCredito = " & ConverteNumeroSQL(LimCredito) & _
              ", Obs1 = " & CVTextoSQL(mvarTextoArea & " ") & _
              ", Obs2 = " & CVTextoSQL(mvarTextoVolume & " ") & _
              ", FlagConf1 = " & ConverteNumeroSQL(RefForn) & _
-             ", CtrPrint = " & ConverteNumeroSQL(IncPvp) & _
+             ", CtrPrint = " & ConverteNumeroSQL(CtrImp) & _
              ", DirFiles = " & CVTextoSQL(mvarDirFiles) & _
              ", DirImagens = " & CVTextoSQL(mvarDirImagens) & _
              ", TpLigCTB = " & mvarTipoLigacao & _
@@ -2459,13 +2456,13 @@ Public Class clsConfigFact
   ''' </summary>
   Public Function SaveDataPMC(ByVal oConn As SqlConnection) As Boolean
     'Escreve a data dos stocks na configuração de base de dados
-    Dim Resulatado As Boolean = True
-    Dim ConnConf As SqlCommand
+    Dim Resultado As Boolean = True
+    Dim CmdConf As SqlCommand
     Dim SQLX As String
 
-    ConnConf = oConn.CreateCommand
+    CmdConf = oConn.CreateCommand
     Try
-      With ConnConf
+      With CmdConf
         .Connection = oConn
         .CommandType = CommandType.Text
         ' PmcData is sent as text, so ControloData receives exactly what LoadConfig will read
@@ -2477,9 +2474,9 @@ Public Class clsConfigFact
     Catch ex As Exception
       mvarErro = -2
       mvarMensagem = "Erro ao actualizar Data PMC:" & ex.Message
-      Resulatado = False
+      Resultado = False
     End Try
-    Return Resulatado
+    Return Resultado
 
   End Function
 
@@ -2550,7 +2547,7 @@ Public Class clsConfigFact
   ''' a SqlException; other exceptions reach the caller.
   ''' </summary>
   Public Function NumSeqMapa(ByVal oConn As SqlConnection) As Integer
-    Dim ConnConf As SqlCommand
+    Dim CmdConf As SqlCommand
     Dim Leitor As SqlDataReader
     Dim SQLX As String
     Dim LastMapa As Integer
@@ -2558,11 +2555,11 @@ Public Class clsConfigFact
     Dim TrMapa As SqlTransaction = Nothing
     NewMapa = 0
     mvarErro = 0
-    ConnConf = oConn.CreateCommand
+    CmdConf = oConn.CreateCommand
 
     Try
       TrMapa = oConn.BeginTransaction
-      With ConnConf
+      With CmdConf
         .Connection = oConn
         .Transaction = TrMapa
         .CommandType = CommandType.Text
@@ -3212,7 +3209,7 @@ Public Class clsConfigFact
   Public Function GetNumExport(ByVal oConn As SqlConnection) As Integer
     Dim LinCmd As SqlCommand
     Dim Leitor As SqlDataReader = Nothing
-    Dim NumUpd As Integer
+    Dim NumExport As Integer
     Dim sSQL As String
 
 
@@ -3231,27 +3228,27 @@ Public Class clsConfigFact
         Leitor = .ExecuteReader
       End With
       If Leitor.Read Then
-        NumUpd = CInt(Val("" & Leitor.GetString(Leitor.GetOrdinal("ValueCFG"))))
+        NumExport = CInt(Val("" & Leitor.GetString(Leitor.GetOrdinal("ValueCFG"))))
       Else
         ' With no EXPNUM row, 1 is returned although LoadCamposAdicionais would leave ExportNum at
         ' 0, and PutNumExport cannot advance a row that does not exist.
-        NumUpd = 1
+        NumExport = 1
       End If
     Catch Sx As SqlException
-      NumUpd = 1
+      NumExport = 1
     Catch dx As DataException
-      NumUpd = 1
+      NumExport = 1
     Catch ex As Exception
-      NumUpd = 1
+      NumExport = 1
     Finally
       If Leitor IsNot Nothing Then Leitor.Close()
     End Try
 
     ' The cache is updated even on the fallback path, so a following PutNumExport compares against
     ' 1.
-    ExportNum = NumUpd
+    ExportNum = NumExport
 
-    Return NumUpd
+    Return NumExport
   End Function
 
   ''' <summary>

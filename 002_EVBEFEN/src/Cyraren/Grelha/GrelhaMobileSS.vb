@@ -15,7 +15,7 @@ Namespace Cyraren.Grelha
     ''' <summary>
     ''' Index of the last column, not the count: -1 when empty, 0 after the first AddColuna.
     ''' </summary>
-    Private m_CountColunas As Integer = -1
+    Private m_UltimaColuna As Integer = -1
     Private m_CabBackColor As Integer
     Private m_CabForeColor As Integer
     Private m_SelectionBackColor As Integer
@@ -54,7 +54,7 @@ Namespace Cyraren.Grelha
     ''' </summary>
     Public Sub ClearColunas()
       m_Colunas = Nothing
-      m_CountColunas = -1
+      m_UltimaColuna = -1
     End Sub
 
     Public Property ColFixas() As Integer
@@ -116,10 +116,10 @@ Namespace Cyraren.Grelha
     ''' </summary>
     Public Property ColunaMax() As Integer
       Get
-        ColunaMax = m_CountColunas
+        ColunaMax = m_UltimaColuna
       End Get
       Set(ByVal Value As Integer)
-        m_CountColunas = Value
+        m_UltimaColuna = Value
       End Set
     End Property
 
@@ -197,7 +197,7 @@ Namespace Cyraren.Grelha
     End Property
 
     ''' <summary>
-    ''' Replacing the array does not change m_CountColunas.
+    ''' Replacing the array does not change m_UltimaColuna.
     ''' </summary>
     Public Property Colunas() As ColunaSS()
       Get
@@ -213,11 +213,11 @@ Namespace Cyraren.Grelha
     ''' index 0 and length 1, the second index 1 and length 2.
     ''' </summary>
     Public Sub AddColuna(ByVal Titulo As String, ByVal Campo As String, ByVal Largura As Integer, ByVal Estilo As String)
-      m_CountColunas = m_CountColunas + 1
-      ReDim Preserve m_Colunas(m_CountColunas)
+      m_UltimaColuna = m_UltimaColuna + 1
+      ReDim Preserve m_Colunas(m_UltimaColuna)
 
-      m_Colunas(m_CountColunas) = New ColunaSS()
-      With m_Colunas(m_CountColunas)
+      m_Colunas(m_UltimaColuna) = New ColunaSS()
+      With m_Colunas(m_UltimaColuna)
         .Campo = Campo
         ' Width goes through CStr here and back through CInt in ColunaSS.Largura.
         .Largura = CStr(Largura)
@@ -230,7 +230,7 @@ Namespace Cyraren.Grelha
     ''' Out-of-range indices give Nothing rather than an exception.
     ''' </summary>
     Public Function GetColuna(ByVal i As Integer) As ColunaSS
-      If i > m_CountColunas Or i < 0 Then
+      If i > m_UltimaColuna Or i < 0 Then
         Return Nothing
       Else
         GetColuna = m_Colunas(i)

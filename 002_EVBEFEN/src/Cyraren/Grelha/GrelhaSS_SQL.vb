@@ -549,12 +549,12 @@ Public Class GrelhaSS_SQL
             MovePrevious = False
         End Try
     End Function
-    Public Function MoveFrist() As Boolean
+    Public Function MoveFirst() As Boolean
         Try
             m_grid.ActiveRowIndex = 0
-            MoveFrist = True
+            MoveFirst = True
         Catch err As Exception
-            MoveFrist = False
+            MoveFirst = False
         End Try
     End Function
     ''' <summary>
