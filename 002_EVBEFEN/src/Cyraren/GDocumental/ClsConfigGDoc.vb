@@ -366,9 +366,9 @@ Public Class clsConfigGDoc
     ''' <summary>
     ''' Reads and writes mvarPrecoFormato, which Inicializar sets to "#,##0".
     ''' </summary>
-    Public Property PesoFormato() As String
+    Public Property PrecoFormato() As String
         Get
-            PesoFormato = mvarPrecoFormato
+            PrecoFormato = mvarPrecoFormato
         End Get
         Set(ByVal Value As String)
             mvarPrecoFormato = Value

@@ -15,8 +15,8 @@ Public Class clsConfigFact
   ''' </summary>
   Private m_SemLinhas As Boolean
   ''' <summary>
-  ''' Backs PesoFormato, not a separately named price property. LoadConfig fills it from the
-  ''' FormatoBasePrecoUnitario column and SaveConfig writes it back there.
+  ''' Backs PrecoFormato. LoadConfig fills it from the FormatoBasePrecoUnitario column and
+  ''' SaveConfig writes it back there.
   ''' </summary>
   Private mvarPrecoFormato As String
   Private mvarQuantidadeFormato As String
@@ -1850,13 +1850,13 @@ Public Class clsConfigFact
   End Property
 
   ''' <summary>
-  ''' Despite its name, this exposes the unit-price format field, so setting it changes what
-  ''' SaveConfig writes to FormatoBasePrecoUnitario.
+  ''' The unit-price format, so setting it changes what SaveConfig writes to
+  ''' FormatoBasePrecoUnitario.
   ''' </summary>
-  Public Property PesoFormato() As String
+  Public Property PrecoFormato() As String
     Get
 
-      PesoFormato = mvarPrecoFormato
+      PrecoFormato = mvarPrecoFormato
 
     End Get
     Set(ByVal Value As String)
@@ -2487,7 +2487,7 @@ Public Class clsConfigFact
   Public Sub Inicializar()
 
     mvarQuantidadeFormato = "#,##0.000"
-    ' This is the unit-price format that PesoFormato exposes. LoadConfig replaces it with
+    ' This is the unit-price format that PrecoFormato exposes. LoadConfig replaces it with
     ' "#,##0.0" when a ConfigBase row exists.
     mvarPrecoFormato = "#,##0"
 
