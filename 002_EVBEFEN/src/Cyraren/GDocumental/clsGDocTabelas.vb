@@ -18,8 +18,8 @@ Public Class ClsGDocTabelas
     Private mvarClassificacao As String
     Private mvarGrupo As String
     Private mvarGrupoUser As String
-    Private mvarUser As String 'gdocuser
-    Private mvarUserLista As String 'Users
+    Private mvarUser As String 'Users
+    Private mvarUserLista As String 'UserLista
     Private mvarArquivo As String
     Private mvarPermissoes As String
     Private mvarVersao As String
@@ -270,8 +270,6 @@ Public Class ClsGDocTabelas
         mvarPasta = "GDocPasta"
         mvarPermissoes = "GDocPermi"
         mvarSeparador = "GDocSP"
-        ' The User property defaults to "Users", while UserLista defaults to "UserLista". The
-        ' trailing comments on these two fields name the tables the other way round.
         mvarUser = "Users"
         mvarUserLista = "UserLista"
         mvarVersao = "GDocVersao"
