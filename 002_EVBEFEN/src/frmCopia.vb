@@ -982,7 +982,7 @@ Openit:
             PanelFiltro.Enabled = False
 
             If MsgBox("Confirma a criação de Novo Inventário", _
-                      MsgBoxStyle.YesNo, "Copia de dados") = Windows.Forms.DialogResult.Yes Then
+                      MsgBoxStyle.YesNo, "Copia de dados") = MsgBoxResult.Yes Then
 
                 If Not ExecutarPassagemDados(sMessage) Then
 
@@ -1085,18 +1085,17 @@ Openit:
     End Sub
 
     Private Sub ArmInf_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ArmInf.KeyDown
-        ' Key codes follow the Keys enumeration: 40 (Down) and 13 (Enter) move forward, 38 (Up)
-        ' moves back, and 27 (Escape) leaves. Fields are visited in the order RefInv, RefInf,
+        ' Down and Enter move forward, Up moves back, and Escape leaves. Fields are visited in the order RefInv, RefInf,
         ' RefSup, ArmInf, ArmSup.
-        If e.KeyCode = 40 Or e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Down Or e.KeyCode = Keys.Enter Then
             '
             ArmSup.Focus()
 
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
 
             RefSup.Focus()
 
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
 
             ExitForm()
 
@@ -1107,16 +1106,16 @@ Openit:
     Private Sub ArmSup_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ArmSup.KeyDown
         ' Down or Enter on the last field starts the copy directly, the same path the Ok button
         ' takes in filter mode.
-        If e.KeyCode = 40 Or e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Down Or e.KeyCode = Keys.Enter Then
             '
             ExecutarCopia()
 
 
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
 
             ArmInf.Focus()
 
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
 
             ExitForm()
 
@@ -1127,15 +1126,15 @@ Openit:
     ''' Forward goes to RefSup and back goes to RefInv.
     ''' </summary>
     Private Sub RefInf_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles RefInf.KeyDown
-        If e.KeyCode = 40 Or e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Down Or e.KeyCode = Keys.Enter Then
             '
             RefSup.Focus()
 
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
 
             RefInv.Focus()
 
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
 
             ExitForm()
 
@@ -1146,16 +1145,16 @@ Openit:
     ''' Forward goes to ArmInf and back goes to RefInf.
     ''' </summary>
     Private Sub RefSup_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles RefSup.KeyDown
-        If e.KeyCode = 40 Or e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Down Or e.KeyCode = Keys.Enter Then
             '
             ArmInf.Focus()
 
 
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
 
             RefInf.Focus()
 
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
 
             ExitForm()
 
@@ -1290,7 +1289,7 @@ Openit:
         Dim sMessage As String = ""
 
         If MsgBox("Confirma a anulação da contagem", MsgBoxStyle.YesNo, "Contagem de Inventário") _
-                         = Windows.Forms.DialogResult.Yes Then
+                         = MsgBoxResult.Yes Then
 
 
             If LimparInventario(sMessage) Then
@@ -1320,11 +1319,11 @@ Openit:
 
     Private Sub RefInv_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles RefInv.KeyDown
         ' First field: Down or Enter moves to RefInf and Escape leaves; Up has no target here.
-        If e.KeyCode = 40 Or e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Down Or e.KeyCode = Keys.Enter Then
             '
             RefInf.Focus()
 
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
 
             ExitForm()
 

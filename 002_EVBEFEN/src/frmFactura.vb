@@ -233,17 +233,17 @@ Public Class frmFactura
     End Sub
 
     ''' <summary>
-    ''' KeyCodes are Keys values. 40 (Down) and 13 (Enter) move to the customer box, 27 (Escape)
-    ''' leaves the form, 46 (Delete) clears the box, and 38 (Up) wraps round to Sair.
+    ''' Down and Enter move to the customer box, Escape leaves the form, Delete clears the box,
+    ''' and Up wraps round to Sair.
     ''' </summary>
     Private Sub EcrArm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrArm.KeyDown
-        If e.KeyCode = 40 Or e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Down Or e.KeyCode = Keys.Enter Then
             EcrEntidade.Focus()
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
             ExitForm()
-        ElseIf e.KeyCode = 46 Then
+        ElseIf e.KeyCode = Keys.Delete Then
             EcrArm.Text = ""
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             EcrCancel.Focus()
         End If
 
@@ -266,17 +266,17 @@ Public Class frmFactura
     ''' Setting e.Handled stops the TextBox from also acting on the key.
     ''' </summary>
     Private Sub EcrEntidade_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrEntidade.KeyDown
-        If e.KeyCode = 40 Or e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Down Or e.KeyCode = Keys.Enter Then
             'VALIDAR ENTIDADE
             ValidarArmazemCliente()
             e.Handled = True
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
             ExitForm()
             e.Handled = True
-        ElseIf e.KeyCode = 46 Then
+        ElseIf e.KeyCode = Keys.Delete Then
             EcrEntidade.Text = ""
             e.Handled = True
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             EcrArm.Focus()
             e.Handled = True
         End If
@@ -300,13 +300,13 @@ Public Class frmFactura
     ''' Focus only reaches EcrOk after validation has enabled it.
     ''' </summary>
     Private Sub EcrOk_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrOk.KeyDown
-        If e.KeyCode = 38 Then
+        If e.KeyCode = Keys.Up Then
             EcrEntidade.Focus()
-        ElseIf e.KeyCode = 37 Then
+        ElseIf e.KeyCode = Keys.Left Then
             EcrCancel.Focus()
-        ElseIf e.KeyCode = 13 Or e.KeyCode = 40 Or e.KeyCode = 39 Then
+        ElseIf e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Or e.KeyCode = Keys.Right Then
             InicioRecolhaProdutos()
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
             ExitForm()
         End If
 
@@ -325,13 +325,13 @@ Public Class frmFactura
     ''' the form.
     ''' </summary>
     Private Sub EcrCancel_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrCancel.KeyDown
-        If e.KeyCode = 38 Then
+        If e.KeyCode = Keys.Up Then
             EcrEntidade.Focus()
             e.Handled = True
-        ElseIf e.KeyCode = 39 Then
+        ElseIf e.KeyCode = Keys.Right Then
             If btOK.Enabled Then EcrOk.Focus()
             e.Handled = True
-        ElseIf e.KeyCode = 13 Or e.KeyCode = 40 Or e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Or e.KeyCode = Keys.Escape Then
             ExitForm()
             e.Handled = True
         End If
@@ -475,14 +475,14 @@ Public Class frmFactura
     ''' VoltaEcraInicial, and Delete clears the field.
     ''' </summary>
     Private Sub EcrProduto_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrProduto.KeyDown
-        If e.KeyCode = 13 Or e.KeyCode = 40 Then
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Then
             ValidarProduto()
-        ElseIf e.KeyCode = 38 Then 'seta cima
+        ElseIf e.KeyCode = Keys.Up Then 'seta cima
             EcrEnd.Focus()
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
             'VOLTA AO ECRÃ INICIAL COM CONFIRMAÇÃO
             VoltaEcraInicial()
-        ElseIf e.KeyCode = 46 Then
+        ElseIf e.KeyCode = Keys.Delete Then
             EcrProduto.Text = ""
         End If
 
@@ -496,11 +496,11 @@ Public Class frmFactura
     ''' Left also cancels the load, and Right moves to Conferir.
     ''' </summary>
     Private Sub EcrBack_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrBack.KeyDown
-        If e.KeyCode = 37 Or e.KeyCode = 13 Or e.KeyCode = 40 Or e.KeyCode = 27 Then
+        If e.KeyCode = Keys.Left Or e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Or e.KeyCode = Keys.Escape Then
             VoltaEcraInicial()
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             EcrProduto.Focus()
-        ElseIf e.KeyCode = 39 Then
+        ElseIf e.KeyCode = Keys.Right Then
             EcrLista.Focus()
         End If
     End Sub
@@ -585,12 +585,12 @@ Public Class frmFactura
     ''' the texts screen first.
     ''' </summary>
     Private Sub EcrEnd_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrEnd.KeyDown
-        If e.KeyCode = 13 Or e.KeyCode = 40 Or e.KeyCode = 39 Then
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Or e.KeyCode = Keys.Right Then
             'Mostrar Painel03
             ActivarEcraFinal()
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             EcrProduto.Focus()
-        ElseIf e.KeyCode = 37 Then
+        ElseIf e.KeyCode = Keys.Left Then
             EcrLista.Focus()
 
         End If
@@ -617,13 +617,13 @@ Public Class frmFactura
     ''' PanData.
     ''' </summary>
     Private Sub EcrReturn_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrReturn.KeyDown
-        If e.KeyCode = 13 Or e.KeyCode = 40 Or e.KeyCode = 27 Then
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Or e.KeyCode = Keys.Escape Then
             'VOLTAR AO ECRÃ DE CARGA
             VoltarEcraCarga()
             'Voltar Painel02 e mostrar produto.
-        ElseIf e.KeyCode = 39 Then
+        ElseIf e.KeyCode = Keys.Right Then
             EcrGravar.Focus()
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             If chkBloq.Checked = False Then
                 ecrDt.Focus()
             End If
@@ -648,14 +648,14 @@ Public Class frmFactura
     ''' shipping text.
     ''' </summary>
     Private Sub EcrGravar_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrGravar.KeyDown
-        If e.KeyCode = 13 Or e.KeyCode = 40 Then
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Then
             'Gravar 
             RegistoFinalCarga()
-        ElseIf e.KeyCode = 37 Then
+        ElseIf e.KeyCode = Keys.Left Then
             EcrReturn.Focus()
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
             VoltarEcraCarga()
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             EcrTxtExp.Focus()
         End If
     End Sub
@@ -710,13 +710,13 @@ Public Class frmFactura
     ''' </summary>
     Private Sub EcrDtHr_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ecrDt.KeyDown, EcrHr.KeyDown
         Dim x As DateTimePicker = CType(sender, DateTimePicker)
-        If e.KeyCode = 13 Or e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Enter Then
             If x Is ecrDt Then
                 EcrHr.Focus()
             ElseIf x Is EcrHr Then
                 EcrVol.Focus()
             End If
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
             EcrReturn.Focus()
         End If
 
@@ -727,7 +727,7 @@ Public Class frmFactura
     ''' </summary>
     Private Sub EcrVol_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles EcrVol.KeyPress, EcrExp.KeyPress
         If Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57 Then
-            If Asc(e.KeyChar) <> 8 Then
+            If e.KeyChar <> ControlChars.Back Then
                 e.Handled = True
             End If
         End If
@@ -735,11 +735,11 @@ Public Class frmFactura
     End Sub
 
     Private Sub EcrVol_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrVol.KeyDown
-        If e.KeyCode = 27 Then
+        If e.KeyCode = Keys.Escape Then
             EcrReturn.Focus()
-        ElseIf e.KeyCode = 13 Or e.KeyCode = 40 Then
+        ElseIf e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Then
             EcrExp.Focus()
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             EcrHr.Focus()
         End If
     End Sub
@@ -748,23 +748,23 @@ Public Class frmFactura
     ''' Enter jumps to Gravar, and Down goes to the free shipping text.
     ''' </summary>
     Private Sub EcrExp_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrExp.KeyDown
-        If e.KeyCode = 27 Then
+        If e.KeyCode = Keys.Escape Then
             EcrReturn.Focus()
-        ElseIf e.KeyCode = 40 Then
+        ElseIf e.KeyCode = Keys.Down Then
             EcrTxtExp.Focus()
-        ElseIf e.KeyCode = 13 Then
+        ElseIf e.KeyCode = Keys.Enter Then
             EcrGravar.Focus()
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             EcrVol.Focus()
         End If
     End Sub
 
     Private Sub EcrTxtExp_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrTxtExp.KeyDown
-        If e.KeyCode = 27 Then
+        If e.KeyCode = Keys.Escape Then
             EcrReturn.Focus()
-        ElseIf e.KeyCode = 40 Or e.KeyCode = 13 Then
+        ElseIf e.KeyCode = Keys.Down Or e.KeyCode = Keys.Enter Then
             EcrGravar.Focus()
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             EcrExp.Focus()
         End If
     End Sub
@@ -794,11 +794,11 @@ Public Class frmFactura
     End Sub
 
     Private Sub btReturn_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles btReturn.KeyDown
-        If e.KeyCode = 37 Or e.KeyCode = 13 Or e.KeyCode = 40 Or e.KeyCode = 27 Then
+        If e.KeyCode = Keys.Left Or e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Or e.KeyCode = Keys.Escape Then
             VoltarEcraCarga()
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             ecrDt.Focus()
-        ElseIf e.KeyCode = 39 Then
+        ElseIf e.KeyCode = Keys.Right Then
             EcrGravar.Focus()
         End If
     End Sub
@@ -1008,13 +1008,13 @@ Public Class frmFactura
 
     Private Sub EcrLista_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrLista.KeyDown
 
-        If e.KeyCode = 13 Or e.KeyCode = 40 Or e.KeyCode = 27 Then
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Or e.KeyCode = Keys.Escape Then
             AbrirConferirCarga()
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             EcrProduto.Focus()
-        ElseIf e.KeyCode = 39 Then
+        ElseIf e.KeyCode = Keys.Right Then
             EcrEnd.Focus()
-        ElseIf e.KeyCode = 37 Then
+        ElseIf e.KeyCode = Keys.Left Then
             EcrBack.Focus()
         End If
     End Sub
@@ -1024,7 +1024,7 @@ Public Class frmFactura
     End Sub
 
     Private Sub GridCarga_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        If e.KeyCode = 27 Then
+        If e.KeyCode = Keys.Escape Then
             FechaLista()
         End If
 
@@ -1058,7 +1058,7 @@ Public Class frmFactura
                 If cEcr.Text.IndexOf([cChar]) >= 0 Then
                     e.Handled = True
                 End If
-            ElseIf Asc(e.KeyChar) <> 8 Then
+            ElseIf e.KeyChar <> ControlChars.Back Then
                 e.Handled = True
             End If
         End If
@@ -1158,13 +1158,13 @@ Public Class frmFactura
     ''' ecrDt's KeyDown is also handled by EcrDtHr_KeyDown, and both send Enter to EcrHr.
     ''' </summary>
     Private Sub ecrDt_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ecrDt.KeyDown
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             EcrHr.Focus()
         End If
     End Sub
 
     Private Sub EcrHr_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrHr.KeyDown
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             ecrDt.Focus()
         End If
     End Sub

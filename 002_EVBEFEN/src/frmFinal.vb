@@ -74,7 +74,7 @@ Public Class frmFinal
     Private Sub CaixaTexto_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrNome.KeyDown, EcrMorada.KeyDown, EcrLocalidade.KeyDown, EcrCPostal.KeyDown, EcrTelefone.KeyDown, EcrNotas.KeyDown
         Dim x As TextBox
         x = CType(sender, TextBox)
-        If e.KeyCode = 40 Or e.KeyCode = 13 Then   ' DOWN Or ENTER
+        If e.KeyCode = Keys.Down Or e.KeyCode = Keys.Enter Then
             If x Is EcrNome Then EcrMorada.Focus()
             If x Is EcrMorada Then EcrLocalidade.Focus()
             If x Is EcrLocalidade Then EcrCPostal.Focus()
@@ -82,14 +82,14 @@ Public Class frmFinal
             If x Is EcrTelefone Then EcrNotas.Focus()
             If x Is EcrNotas Then btOK.Focus()
             e.Handled = True
-        ElseIf e.KeyCode = 38 Then                 ' UP
+        ElseIf e.KeyCode = Keys.Up Then
             If x Is EcrMorada Then EcrNome.Focus()
             If x Is EcrLocalidade Then EcrMorada.Focus()
             If x Is EcrCPostal Then EcrLocalidade.Focus()
             If x Is EcrTelefone Then EcrCPostal.Focus()
             If x Is EcrNotas Then EcrTelefone.Focus()
             e.Handled = True
-        ElseIf e.KeyCode = 27 Then                 ' ESC
+        ElseIf e.KeyCode = Keys.Escape Then
             ExitForm()
             e.Handled = True
         End If

@@ -93,7 +93,7 @@ Partial Public Class frmGuia
     ''' </summary>
     Private Sub EcrMes_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles EcrMes.KeyPress, EcrDia.KeyPress, EcrHora.KeyPress, EcrMin.KeyPress, EcrExp.KeyPress, EcrVol.KeyPress
         If Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57 Then
-            If Asc(e.KeyChar) <> 8 Then
+            If e.KeyChar <> ControlChars.Back Then
                 e.Handled = True
             End If
         End If
@@ -127,13 +127,13 @@ Partial Public Class frmGuia
     End Sub
 
     Private Sub btReturn_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles btReturn.KeyDown
-        ' The four codes in this test all leave the final panel through VoltarEcraCarga. Code 38
-        ' moves focus to EcrDia and code 39 moves it to EcrGravar.
-        If e.KeyCode = 37 Or e.KeyCode = 13 Or e.KeyCode = 40 Or e.KeyCode = 27 Then
+        ' The four keys in this test all leave the final panel through VoltarEcraCarga. Up moves
+        ' focus to EcrDia and Right moves it to EcrGravar.
+        If e.KeyCode = Keys.Left Or e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Or e.KeyCode = Keys.Escape Then
             VoltarEcraCarga()
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             EcrDia.Focus()
-        ElseIf e.KeyCode = 39 Then
+        ElseIf e.KeyCode = Keys.Right Then
             EcrGravar.Focus()
         End If
 
@@ -151,7 +151,7 @@ Partial Public Class frmGuia
             mes = CInt(EcrMes.Text)
         Catch ex As Exception
             Resposta = False
-            MsgBox("Verifique o mes de carga.", 64, "Validações Finais")
+            MsgBox("Verifique o mes de carga.", MsgBoxStyle.Information, "Validações Finais")
             EcrMes.Focus()
             Resposta = False
         End Try
@@ -160,7 +160,7 @@ Partial Public Class frmGuia
                 dia = CInt(EcrDia.Text)
             Catch ex As Exception
                 Resposta = False
-                MsgBox("Verifique o dia de carga.", 64, "Validações Finais")
+                MsgBox("Verifique o dia de carga.", MsgBoxStyle.Information, "Validações Finais")
                 EcrDia.Focus()
                 Resposta = False
             End Try
@@ -189,7 +189,7 @@ Partial Public Class frmGuia
                 ' Any range failure moves focus to EcrMes, even when only the day was out of
                 ' range.
                 If Not (Resposta) Then
-                    MsgBox("Verifique a data de carga.", 64, "Validações Finais")
+                    MsgBox("Verifique a data de carga.", MsgBoxStyle.Information, "Validações Finais")
                     EcrMes.Focus()
                 End If
             End If
@@ -209,7 +209,7 @@ Partial Public Class frmGuia
             hora = CInt(EcrHora.Text)
         Catch ex As Exception
             Resposta = False
-            MsgBox("Verifique a hora de carga.", 64, "Validações Finais")
+            MsgBox("Verifique a hora de carga.", MsgBoxStyle.Information, "Validações Finais")
             EcrHora.Focus()
             Resposta = False
         End Try
@@ -218,17 +218,17 @@ Partial Public Class frmGuia
                 min = CInt(EcrMin.Text)
             Catch ex As Exception
                 Resposta = False
-                MsgBox("Verifique os minutos da hora de carga.", 64, "Validações Finais")
+                MsgBox("Verifique os minutos da hora de carga.", MsgBoxStyle.Information, "Validações Finais")
                 EcrMin.Focus()
                 Resposta = False
             End Try
             If Resposta Then
                 If hora < 0 Or hora > 23 Then
                     Resposta = False
-                    MsgBox("Verifique a hora de carga.", 64, "Validações Finais")
+                    MsgBox("Verifique a hora de carga.", MsgBoxStyle.Information, "Validações Finais")
                 ElseIf min < 0 Or min > 59 Then
                     Resposta = False
-                    MsgBox("Verifique os minutos da hora de carga.", 64, "Validações Finais")
+                    MsgBox("Verifique os minutos da hora de carga.", MsgBoxStyle.Information, "Validações Finais")
                 End If
             End If
         End If
@@ -242,12 +242,12 @@ Partial Public Class frmGuia
     ''' </summary>
     Public Sub GravarCarga()
         If myDoc.Linhas <= 0 Then
-            MsgBox("Não foram indicados produtos para carga.", 64, "Validações Finais.")
+            MsgBox("Não foram indicados produtos para carga.", MsgBoxStyle.Information, "Validações Finais.")
             EcrReturn.Focus()
         Else
             If VerificarDataCarga() Then
                 If VerificarHoraCarga() Then
-                    If MsgBox("Termina esta carga", 4) = vbYes Then
+                    If MsgBox("Termina esta carga", MsgBoxStyle.YesNo) = vbYes Then
                         RegistoFinalCarga()
                     Else
                         EcrReturn.Focus()
@@ -283,7 +283,7 @@ Partial Public Class frmGuia
             Resposta = False
         End Try
         If Not Resposta Then
-            MsgBox("Falha ao Converter Data ou Hora", 16, "Validações Finais")
+            MsgBox("Falha ao Converter Data ou Hora", MsgBoxStyle.Critical, "Validações Finais")
             EcrMes.Focus()
             Exit Sub
         End If
@@ -311,7 +311,7 @@ Partial Public Class frmGuia
         Operacao = ListaOP.SelectedIndex
         CodDoc = EcrCodDoc.Text
         If Not myDoc.FecharPedido(Operacao, CodDoc, Ano, Mes, Dia, Hora, Min, Vol, pexp, matr, Descarga, obs1, obs2, obs3, BIL, GUIA, ETIQUETA, PrintEtiq) Then
-            MsgBox("Falha ao fechar pedido." & vbCr & myDoc.Message, 16, "Fechar Pedido")
+            MsgBox("Falha ao fechar pedido." & vbCr & myDoc.Message, MsgBoxStyle.Critical, "Fechar Pedido")
             EcrReturn.Focus()
         Else
             ' For operations above 0, the order reference is shown and kept in myLastPedido, which
@@ -351,7 +351,7 @@ Partial Public Class frmGuia
             ' If the connection cannot open, a message is shown and the panels stay as they were.
             ConnectionX.Open()
         Catch ex As SqlException
-            MsgBox("Abir Ligação:" & ex.Message, 16, "Lista de Carga")
+            MsgBox("Abir Ligação:" & ex.Message, MsgBoxStyle.Critical, "Lista de Carga")
             Exit Sub
         End Try
         'construct a Sql statement
@@ -520,13 +520,13 @@ Partial Public Class frmGuia
         ' An empty table makes Count - 1 equal -1, so even index 0 fails this test and the no-line
         ' message is shown.
         If myIndex >= 0 AndAlso myIndex <= DSData.Tables("LISTA").Rows.Count - 1 Then
-            If MsgBox("Confirma", 4, "Eliminar Linha") = vbYes Then
+            If MsgBox("Confirma", MsgBoxStyle.YesNo, "Eliminar Linha") = vbYes Then
                 myKey = DSData.Tables("LISTA").Rows(myIndex).Item("ID")
                 With myDoc
                     If .EliminarLinha(myKey) Then
                         MostraListaDados()
                     Else
-                        MsgBox(.Message, 16, "Eliminar Linha")
+                        MsgBox(.Message, MsgBoxStyle.Critical, "Eliminar Linha")
                         GridCarga.Focus()
                     End If
                 End With
@@ -534,7 +534,7 @@ Partial Public Class frmGuia
                 GridCarga.Focus()
             End If
         Else
-            MsgBox("Não tem linha seleccionada.", 16, "Eliminar Linha")
+            MsgBox("Não tem linha seleccionada.", MsgBoxStyle.Critical, "Eliminar Linha")
         End If
 
         Exit Sub

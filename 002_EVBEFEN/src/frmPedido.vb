@@ -197,15 +197,14 @@ Public Class frmPedido
     ' ---------------------------------------------
 
     Private Sub EcrEntidade_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrEntidade.KeyDown
-        ' Key codes: 40 Down and 13 Enter validate, 27 Esc leaves the form, 46 Delete clears the
-        ' field.
-        If e.KeyCode = 40 Or e.KeyCode = 13 Then
+        ' Down and Enter validate, Escape leaves the form, Delete clears the field.
+        If e.KeyCode = Keys.Down Or e.KeyCode = Keys.Enter Then
             ValidarCliente()
             e.Handled = True
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
             ExitForm()
             e.Handled = True
-        ElseIf e.KeyCode = 46 Then
+        ElseIf e.KeyCode = Keys.Delete Then
             EcrEntidade.Text = ""
             e.Handled = True
         End If
@@ -222,13 +221,13 @@ Public Class frmPedido
     ' ---------------------------------------------
 
     Private Sub EcrOk_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrOk.KeyDown
-        If e.KeyCode = 38 Then          ' UP
+        If e.KeyCode = Keys.Up Then
             EcrInterna.Focus()
-        ElseIf e.KeyCode = 37 Then      ' LEFT
+        ElseIf e.KeyCode = Keys.Left Then
             EcrCancel.Focus()
-        ElseIf e.KeyCode = 13 Or e.KeyCode = 40 Or e.KeyCode = 39 Then   ' ENTER DOWN RIGHT
+        ElseIf e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Or e.KeyCode = Keys.Right Then
             GoNext()
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
             ExitForm()
             ' escape
         End If
@@ -246,13 +245,13 @@ Public Class frmPedido
     ' ---------------------------------------------
 
     Private Sub EcrCancel_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrCancel.KeyDown
-        If e.KeyCode = 38 Then          ' UP
+        If e.KeyCode = Keys.Up Then
             EcrEntidade.Focus()
             e.Handled = True
-        ElseIf e.KeyCode = 39 Then      ' RIGHT
+        ElseIf e.KeyCode = Keys.Right Then
             If btOK.Enabled Then EcrOk.Focus()
             e.Handled = True
-        ElseIf e.KeyCode = 13 Or e.KeyCode = 40 Or e.KeyCode = 27 Then   ' ENTER DOWN ESC
+        ElseIf e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Or e.KeyCode = Keys.Escape Then
             GoBack()
             e.Handled = True
         End If
@@ -414,13 +413,13 @@ Public Class frmPedido
     ' ---------------------------------------------
 
     Private Sub EcrProduto_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrProduto.KeyDown
-        If e.KeyCode = 13 Or e.KeyCode = 40 Then
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Then
             ValidarProduto()
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             EcrCancel.Focus()
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
             VoltaEcraInicial()
-        ElseIf e.KeyCode = 46 Then
+        ElseIf e.KeyCode = Keys.Delete Then
             EcrProduto.Text = ""
         End If
     End Sub
@@ -438,11 +437,11 @@ Public Class frmPedido
     Private Sub EcrSerie_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EcrSerie.KeyDown
         ' CaixaTexto_KeyDown also handles EcrSerie, so both handlers run for the same key; they
         ' move focus to the same fields.
-        If e.KeyCode = 40 Or e.KeyCode = 13 Then   ' DOWN Or ENTER
+        If e.KeyCode = Keys.Down Or e.KeyCode = Keys.Enter Then
             EcrModelo.Focus()
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             EcrProduto.Focus()
-        ElseIf e.KeyCode = 40 Then    ' DOWN
+        ElseIf e.KeyCode = Keys.Down Then
             EcrModelo.Focus()
         End If
     End Sub
@@ -672,21 +671,21 @@ Public Class frmPedido
 
         Dim x As TextBox
         x = CType(sender, TextBox)
-        If e.KeyCode = 40 Or e.KeyCode = 13 Then   ' DOWN Or ENTER
+        If e.KeyCode = Keys.Down Or e.KeyCode = Keys.Enter Then
             If x Is EcrExterna Then EcrInterna.Focus()
             If x Is EcrInterna Then EcrOK.Focus()
             If x Is EcrDesign Then EcrSerie.Focus()
             If x Is EcrSerie Then EcrModelo.Focus()
             If x Is EcrModelo Then EcrOk.Focus()
 
-        ElseIf e.KeyCode = 38 Then
+        ElseIf e.KeyCode = Keys.Up Then
             If x Is EcrExterna Then EcrEntidade.Focus()
             If x Is EcrInterna Then EcrExterna.Focus()
             If x Is EcrDesign Then EcrProduto.Focus()
             If x Is EcrSerie Then EcrProduto.Focus()
             If x Is EcrModelo Then EcrSerie.Focus()
 
-        ElseIf e.KeyCode = 27 Then
+        ElseIf e.KeyCode = Keys.Escape Then
             If x Is EcrExterna Then EcrCancel.Focus()
             If x Is EcrInterna Then EcrCancel.Focus()
             If x Is EcrModelo Then EcrCancel.Focus()

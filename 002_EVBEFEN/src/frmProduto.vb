@@ -481,7 +481,7 @@ Exit_Function:
 
     ''' <summary>
     ''' Digits pass. The culture's decimal separator passes only if the box does not already contain
-    ''' one, backspace (8) passes, and every other key is dropped; with "12,5" shown, a second comma
+    ''' one, backspace passes, and every other key is dropped; with "12,5" shown, a second comma
     ''' is rejected.
     ''' </summary>
     Private Sub EcrPvp_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles EcrPvp.KeyPress, _
@@ -502,7 +502,7 @@ Exit_Function:
             If (e.KeyChar = cSeparador) Then
                 If ecr.Text.IndexOf(cSeparador) >= 0 Then e.Handled = True
             Else
-                If Asc(e.KeyChar) <> 8 Then
+                If e.KeyChar <> ControlChars.Back Then
                     e.Handled = True
                 End If
             End If
