@@ -144,9 +144,7 @@ Public Class frmCompra
         Me.chkGuia.Checked = False
         Me.chkEtiq.Checked = False
 
-        Dim Retorno As Boolean = True
-
-        Return Retorno
+        Return True
 
     End Function
 

@@ -54,7 +54,7 @@ Public Class FrmGrelhaSQL
             .CellEdit = CellEditType.ComboBox
             .CellEditCustomControl = CbEstilos
             ' Unlike column 0, this width is not multiplied by Factor.
-            .Width = CInt(60.0)
+            .Width = 60
         End With
         'Apresentar informação do campo que está parametrizar
         eTitulo.Text = "Configurar> " & m_Grelha.Titulo

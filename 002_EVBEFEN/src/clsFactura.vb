@@ -571,7 +571,7 @@ Public Class clsFactura
                 End While
                 MyReader.Close()
                 'Executar os comandos para o pedido
-                For I As Integer = CInt(0) To LinhasCtr.Count - 1
+                For I As Integer = 0 To LinhasCtr.Count - 1
                     SqlIns = CStr(LinhasCtr(I))
                     With Cmd
                         .Transaction = Tran
@@ -581,7 +581,7 @@ Public Class clsFactura
                     End With
                 Next
                 'Executar os comandos para o NS
-                For I As Integer = CInt(0) To NSCtr.Count - 1
+                For I As Integer = 0 To NSCtr.Count - 1
                     SqlIns = CStr(NSCtr(I))
                     With Cmd
                         .Transaction = Tran

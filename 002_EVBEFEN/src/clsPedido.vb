@@ -381,9 +381,7 @@ Public Class clsPedido
         ''' "C001 - Loja".
         ''' </summary>
         Public Function InfoCliente() As String
-            Dim sTmp As String
-            sTmp = Codigo & " - " & Designacao
-            Return sTmp
+            Return Codigo & " - " & Designacao
         End Function
 
     End Structure
@@ -416,9 +414,7 @@ Public Class clsPedido
         End Sub
 
         Public Function InfoProduto() As String
-            Dim sTmp As String
-            sTmp = Codigo & " - " & Designacao
-            Return sTmp
+            Return Codigo & " - " & Designacao
         End Function
 
         ''' <summary>
@@ -483,13 +479,7 @@ Public Class clsPedido
         ''' Returns InfoAvaria unchanged; RegistarPedido uses it as MotivoPedido.
         ''' </summary>
         Public Function Avaria() As String
-            Dim sTmp As String
-            Dim sTmpInfo As String
-
-            sTmpInfo = Me.InfoAvaria
-
-            sTmp = sTmpInfo
-            Return sTmp
+            Return Me.InfoAvaria
 
         End Function
     End Structure

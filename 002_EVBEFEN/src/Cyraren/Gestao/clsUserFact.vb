@@ -719,12 +719,12 @@ Public Class clsUserFact
 
             If oReg.Read Then
 
-                sNumU = Trim(CStr("" + oReg.GetString(oReg.GetOrdinal("NumUsr"))))
+                sNumU = Trim("" + oReg.GetString(oReg.GetOrdinal("NumUsr")))
                 objCrypt.DoDescrypta(sNumU, "user")
                 sNumU = UCase(Trim(objCrypt.Texto))
 
-                sCtrlU = Trim(CStr("" + oReg.GetString(oReg.GetOrdinal("CtrlUsr"))))
-                sPermEncrip = Trim(CStr("" + oReg.GetString(oReg.GetOrdinal("Permissoes"))))
+                sCtrlU = Trim("" + oReg.GetString(oReg.GetOrdinal("CtrlUsr")))
+                sPermEncrip = Trim("" + oReg.GetString(oReg.GetOrdinal("Permissoes")))
 
                 objCrypt.DoEncrypta(sPermEncrip, Codigo)
 
@@ -734,7 +734,7 @@ Public Class clsUserFact
                         m_UsrGDoc.CODIGO = Codigo
                         m_UsrGDoc.nome = Nome
 
-                        sNivel = Trim(CStr("" + oReg.GetString(oReg.GetOrdinal("NivelUsr"))))
+                        sNivel = Trim("" + oReg.GetString(oReg.GetOrdinal("NivelUsr")))
 
                         objCrypt.DoDescrypta(sNivel, (Codigo))
                         If objCrypt.Valido Then
@@ -801,9 +801,9 @@ Public Class clsUserFact
                 If oReg.Read = False Then
                     mvarErro = "U01"
                 Else
-                    tmpNum = CStr("" + oReg.GetString(oReg.GetOrdinal("PwdUsr")))
+                    tmpNum = "" + oReg.GetString(oReg.GetOrdinal("PwdUsr"))
 
-                    CtrlU = Trim(CStr("" + oReg.GetString(oReg.GetOrdinal("CtrlUsr"))))
+                    CtrlU = Trim("" + oReg.GetString(oReg.GetOrdinal("CtrlUsr")))
                     objCrypt.DoDescrypta(tmpNum, tmpCodigo + CtrlU)
                     If objCrypt.Valido = False Then
                         mvarErro = "U02"
@@ -812,15 +812,15 @@ Public Class clsUserFact
                         If UCase(tmpNum) <> UCase(tmpPwd) Then
                             mvarErro = "U03"
                         Else
-                            tmpPwd = CStr("" + oReg.GetString(oReg.GetOrdinal("NivelUsr")))
+                            tmpPwd = "" + oReg.GetString(oReg.GetOrdinal("NivelUsr"))
                             objCrypt.DoDescrypta(tmpPwd, tmpCodigo)
                             If objCrypt.Valido = False Then
                                 mvarErro = "U02"
                             Else
                                 Me.Codigo = tmpCodigo
-                                Me.Nome = Trim(CStr("" + oReg.GetString(oReg.GetOrdinal("NomeUsr"))))
+                                Me.Nome = Trim("" + oReg.GetString(oReg.GetOrdinal("NomeUsr")))
                                 Me.Permissao(objCrypt.Texto)
-                                Me.Propriedades = Trim(CStr("" + oReg.GetString(oReg.GetOrdinal("Permissoes"))))
+                                Me.Propriedades = Trim("" + oReg.GetString(oReg.GetOrdinal("Permissoes")))
                                 If m_CfgLic.AppID = Classes.Cyraren_AppID.Assistencia And Not m_CfgLic.AssistenciaIsolada Then
                                     If Not Me.StatusProp(PermissoesUser.auserAS_AcessoAssistencia) Then
                                         mvarErro = "E01"

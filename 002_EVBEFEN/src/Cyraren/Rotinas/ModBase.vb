@@ -17,15 +17,11 @@ Namespace Cyraren.Rotinas
 
         Public Function AppPath() As String
 
-            Dim strAppPath As String = ""
-
             Dim strMainFile As String
 
             strMainFile = [Assembly].GetExecutingAssembly.GetModules()(0).FullyQualifiedName
 
-            strAppPath = IO.Path.GetFullPath(strMainFile)
-
-            Return strAppPath
+            Return IO.Path.GetFullPath(strMainFile)
 
         End Function
 
@@ -93,7 +89,7 @@ Namespace Cyraren.Rotinas
         Public Function CVReverteSQL(ByRef Campo As String) As String
             'Reverte da funçao CVTextoSQL
             Campo = Campo.Replace("´", "'")
-            CVReverteSQL = "" & Campo & ""
+            CVReverteSQL = Campo
         End Function
 
         Public Function CalculoIva(ByVal IsentoIva As Boolean, ByVal Incidencia As Decimal, ByVal nTxIva As Decimal, ByVal nCasasDec As Integer) As Decimal
