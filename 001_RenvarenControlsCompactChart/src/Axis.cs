@@ -527,7 +527,7 @@ namespace Renvaren.Controls.CompactChart
                     // neighbours do not overlap.
                     labelSpace = (int)Math.Floor(Math.Abs(quant)) - 4;
                     if (IsCategoryAxis || center > (chartArea.Top + chartArea.Bottom) / 2)
-                        text = new Utility.PlaceTextDelegate(Utility.PlaceTextBellow);
+                        text = new Utility.PlaceTextDelegate(Utility.PlaceTextBelow);
                     else
                         text = new Utility.PlaceTextDelegate(Utility.PlaceTextAbove);
                 }

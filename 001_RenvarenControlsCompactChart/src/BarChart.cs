@@ -104,15 +104,15 @@ namespace Renvaren.Controls.CompactChart
             {
                 s = VisibleSeries[i];
                 // A series shorter than DataCount draws only its own values.
-                int lineCount = Math.Min(s.Count, DataCount);
-                if (lineCount == 0)
+                int barCount = Math.Min(s.Count, DataCount);
+                if (barCount == 0)
                     continue;
 
                 Axis axis = s.IsSecondary ? secondary : primary;
                 int cross = axis.GetPosition(axis.CrossingValue);
 
                 Brush b = Utility.GetBrush(s.Color);
-                for (int k = 0; k < lineCount; k++)
+                for (int k = 0; k < barCount; k++)
                 {
                     if (s.SelectedIndex != k)
                         b = Utility.GetBrush(s.Color);

@@ -293,12 +293,12 @@ namespace Renvaren.Controls.CompactChart
         protected virtual int LegendMarkerWidth
         {
             get
-            { return 8; }
+            { return _LegendMarkerWidth; }
         }
         protected virtual int LegendMarkerMinOffset
         {
             get
-            { return 2; }
+            { return _LegendMarkerMinOffset; }
         }
         protected virtual int LegendMarkerMinSize
         {

@@ -463,7 +463,7 @@ namespace Renvaren.Controls.CompactChart
         {
             // Margins are scaled by the same factor as the control, so the chart keeps its layout
             // under the DPI scaling that InitializeComponent turns on.
-            this.Margin *= new SizeF(factor.Width, factor.Height);
+            this.Margin *= factor;
             base.ScaleControl(factor, specified);
         }
         #endregion

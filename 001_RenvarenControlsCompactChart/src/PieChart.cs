@@ -269,7 +269,7 @@ namespace Renvaren.Controls.CompactChart
             {
                 s = VisibleSeries[i];
 
-				a = (double)s.GetCachedValue( 0 ) * KOEF;
+				a = s.GetCachedValue( 0 ) * KOEF;
 				beta += a;
 
 				// The largest series already shows through as the disc, so drawing its slice is
@@ -398,11 +398,11 @@ namespace Renvaren.Controls.CompactChart
 				rowMaxWidth = maxWidth;
 			}
 
-			// The pie legend always uses one column, so colHeight below is simply the column
+			// The pie legend always uses one column, so legendWidth below is simply the column
 			// width.
 			const int numCols = 1;
 
-			int colHeight = rowMaxWidth * numCols;
+			int legendWidth = rowMaxWidth * numCols;
 
 			int numRows = VisibleCount / numCols;
 			if (numRows * numCols < VisibleCount)
@@ -414,7 +414,7 @@ namespace Renvaren.Controls.CompactChart
 
 			int heightOfRows = 0;
 			int rowMaxHeight = minSize;
-			int rowCount;
+			int rowHeight;
 			int j, row;
 			for (j = 0; j < VisibleCount; j++) 
 			{
@@ -444,7 +444,7 @@ namespace Renvaren.Controls.CompactChart
 
 			// The column is flush with the right edge, and the block of rows is centred
 			// vertically, capped at the area height.
-			int left = chartArea.Left + (maxWidth - colHeight);
+			int left = chartArea.Left + (maxWidth - legendWidth);
 			int top = chartArea.Top + (maxHeight - heightOfRows) / 2;
 
 			int rowTop = top;
@@ -455,7 +455,7 @@ namespace Renvaren.Controls.CompactChart
 			int col, currentIndex;
 			for (row = 0; row < numRows; row++) 
 			{
-				rowCount = rowHeights[row];
+				rowHeight = rowHeights[row];
 
 				for (col = 0; col < numCols; col++) 
 				{
@@ -467,8 +467,8 @@ namespace Renvaren.Controls.CompactChart
 
 		            // The marker is centred in a row taller than itself, with at least 2 pixels of
 		            // gap from the row top.
-		            var centerOffset = Math.Max(2, (rowCount - markerMaxSize) / 2);
-		            var markerOffset = Math.Max(0, (markerMaxSize - rowCount) / 2);
+		            var centerOffset = Math.Max(2, (rowHeight - markerMaxSize) / 2);
+		            var markerOffset = Math.Max(0, (markerMaxSize - rowHeight) / 2);
 		            graphics.FillRectangle(Utility.GetBrush(VisibleSeries[currentIndex].Color), colLeft + 2, rowTop + centerOffset, markerMaxSize, markerMaxSize);
 		            graphics.DrawRectangle(Utility.GetPen(Color.Black), colLeft + 2, rowTop + centerOffset, markerMaxSize, markerMaxSize);
 
@@ -482,7 +482,7 @@ namespace Renvaren.Controls.CompactChart
 
 			// Returns the area minus the legend column, so the caller draws the pie in the space
 			// to its left.
-			chartArea.Width -= colHeight;
+			chartArea.Width -= legendWidth;
 			return chartArea;
 		}
         #endregion

@@ -199,7 +199,7 @@ namespace Renvaren.Controls.CompactChart
 
         protected override void OnClearComplete()
         {
-            OnSeriesChanged( (Series) null);
+            OnSeriesChanged(null);
         }
 
         private void OnSeriesChanged(object sender, EventArgs e)

@@ -50,7 +50,7 @@ namespace Renvaren.Controls.CompactChart
         /// maxWidth before 2 pixels of padding are added on each side: a 30-pixel label with
         /// maxWidth 20 gets a rectangle starting at x - 10, 24 pixels wide.
         /// </summary>
-        internal static Rectangle PlaceTextBellow(Graphics gr, string text, Font font, int x, int y, int maxWidth)
+        internal static Rectangle PlaceTextBelow(Graphics gr, string text, Font font, int x, int y, int maxWidth)
         {
             SizeF sz = gr.MeasureString(text, font);
             int height = (int)sz.Height;

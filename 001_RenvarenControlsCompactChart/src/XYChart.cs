@@ -145,7 +145,7 @@ namespace Renvaren.Controls.CompactChart
         {
             get
             {
-                return true; // should be false for bar chart!
+                return true;
             }
         }
 
@@ -188,9 +188,9 @@ namespace Renvaren.Controls.CompactChart
             // first resolve main axis
             Axis axis = MainAxis;
             double min, max;
-            // The range is computed here only when AxisComputation holds the enum's zero value;
-            // otherwise the axis keeps the range it already has.
-            if (axis.AxisComputation == 0)
+            // The range is computed here only when AxisComputation is Automatic; otherwise the
+            // axis keeps the range it already has.
+            if (axis.AxisComputation == AxisComputation.Automatic)
             {
                 if (axis.IsCategoryAxis)
                 {
@@ -415,7 +415,7 @@ namespace Renvaren.Controls.CompactChart
 				numCols = VisibleCount;
 			}
 
-			int colHeight = rowMaxWidth * numCols;
+			int legendWidth = rowMaxWidth * numCols;
 
 			int numRows = VisibleCount / numCols;
 			if (numRows * numCols < VisibleCount)
@@ -427,7 +427,7 @@ namespace Renvaren.Controls.CompactChart
 
 			int heightOfRows = 0;
 			int rowMaxHeight = minSize;
-			int rowCount;
+			int rowHeight;
 			int j, row;
 			for (j = 0; j < VisibleCount; j++) 
 			{
@@ -456,7 +456,7 @@ namespace Renvaren.Controls.CompactChart
 			}
 
 			// The grid is centred horizontally and starts at the top of the area.
-			int left = chartArea.Left + (maxWidth - colHeight) / 2;
+			int left = chartArea.Left + (maxWidth - legendWidth) / 2;
 			int top = chartArea.Top;
 
 			int rowTop = top;
@@ -467,7 +467,7 @@ namespace Renvaren.Controls.CompactChart
 			int col, currentIndex;
 			for (row = 0; row < numRows; row++) 
 			{
-				rowCount = rowHeights[row];
+				rowHeight = rowHeights[row];
 
 				for (col = 0; col < numCols; col++) 
 				{
@@ -479,8 +479,8 @@ namespace Renvaren.Controls.CompactChart
 
 		            // The marker is centred vertically in its row, with at least 2 pixels from the
 		            // row top.
-		            var centerOffset = Math.Max(2, (rowCount - markerMaxSize) / 2);
-		            var markerOffset = Math.Max(0, (markerMaxSize - rowCount) / 2);
+		            var centerOffset = Math.Max(2, (rowHeight - markerMaxSize) / 2);
+		            var markerOffset = Math.Max(0, (markerMaxSize - rowHeight) / 2);
 		            graphics.FillRectangle(Utility.GetBrush(VisibleSeries[currentIndex].Color), colLeft + 2, rowTop + centerOffset, markerMaxSize, markerMaxSize);
 		            graphics.DrawRectangle(Utility.GetPen(Color.Black), colLeft + 2, rowTop + centerOffset, markerMaxSize, markerMaxSize);
 

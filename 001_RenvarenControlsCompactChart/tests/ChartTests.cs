@@ -169,7 +169,7 @@ namespace CompactChart.Tests
             Assert.False(_chart.Controls[0].Visible);
         }
 
-        // Mended slips: each failed before its mend.
+        // Edge cases.
 
         [Fact]
         public void PieTapReportsTheCurrentRow()
