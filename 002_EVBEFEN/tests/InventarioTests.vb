@@ -92,8 +92,8 @@ Public Class InventarioTests
             Next
             UsarFicheiro()
             ' What the server licence holds once frmMain has opened it.
-            Dim app As New clsComandoInv(bd.ConnectionString) With {.AppEmpresa = "Loja Teste", .AppEmpNCtr = "500100200", .AppNumSerie = "S-1"}
-            Using f As New frmCopia(bd.ConnectionString, app)
+            Dim lic As New clsComandoInv(bd.ConnectionString) With {.AppEmpresa = "Loja Teste", .AppEmpNCtr = "500100200", .AppNumSerie = "S-1"}
+            Using f As New frmCopia(bd.ConnectionString, lic)
                 Arrancar(f)
                 Assert.True(f.PanelFiltro.Visible)
                 f.RefInv.Text = "INV1"

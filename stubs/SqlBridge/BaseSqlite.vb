@@ -45,18 +45,18 @@ Namespace SqlBridge
             If m.Success Then
                 ' SELECT … INTO: a table with the query's declared column types, then its rows.
                 Dim consulta As String = "SELECT " & m.Groups(1).Value & " " & m.Groups(3).Value
-                Dim cols As Resultado = Ler(consulta & " LIMIT 0", parametros).Resultados(0)
+                Dim cols As Resultado = Correr(consulta & " LIMIT 0", parametros).Resultados(0)
                 Dim defs As New List(Of String)
                 For i As Integer = 0 To cols.Nomes.Count - 1
                     defs.Add("""" & cols.Nomes(i) & """ " & cols.Tipos(i))
                 Next
-                Ler(TSql.Reescrever("CREATE TABLE " & m.Groups(2).Value & " (" & String.Join(", ", defs) & ")"), Nothing)
+                Correr(TSql.Reescrever("CREATE TABLE " & m.Groups(2).Value & " (" & String.Join(", ", defs) & ")"), Nothing)
                 sql = "INSERT INTO " & m.Groups(2).Value & " " & consulta
             End If
-            Return Ler(sql, parametros)
+            Return Correr(sql, parametros)
         End Function
 
-        Private Function Ler(ByVal sql As String, ByVal parametros As IList(Of KeyValuePair(Of String, Object))) As Lote
+        Private Function Correr(ByVal sql As String, ByVal parametros As IList(Of KeyValuePair(Of String, Object))) As Lote
             Dim lote As New Lote
             If sql.Trim() = "" Then Return lote
             Using cmd As SqliteCommand = m_Conn.CreateCommand()
