@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 
 ''' <summary>
 ''' For job tests that need the central database: starts the SQL Server stand-in in-process on a
-''' free loopback port over a fresh data folder, with the shipped 002_EVBEFEN/db/schema.sql.
+''' free loopback port over a fresh data folder, with the shipped EVBEFEN/db/schema.sql.
 ''' </summary>
 Public NotInheritable Class BaseDadosTeste
     Implements IDisposable
@@ -29,7 +29,7 @@ Public NotInheritable Class BaseDadosTeste
             If IO.File.Exists(f) Then Return f
             pasta = IO.Path.GetDirectoryName(pasta)
         Loop
-        Throw New IO.FileNotFoundException("002_EVBEFEN/db/schema.sql not found")
+        Throw New IO.FileNotFoundException("EVBEFEN/db/schema.sql not found")
     End Function
 
     ''' <summary>Runs one statement whose values are given as @p0, @p1, ...; returns the rows affected.</summary>
