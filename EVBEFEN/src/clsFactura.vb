@@ -467,10 +467,9 @@ Public Class clsFactura
         End Try
         If bOk Then
             Dim MyReader As SqlDataReader = Nothing
-            ' The new IdOp is taken as the highest IdOp among this device's headers still at
-            ' StatusOp -1, read inside the same transaction just after the insert.
-            Cmd.CommandText = "SELECT MAX(IdOp) As Maximo FROM PdaOPMaster " & _
-                " WHERE CodPdaOP = " & CVTextoSQL(m_PDACod) & " AND StatusOp = -1 "
+            ' The new IdOp is taken as this device's highest IdOp, read inside the same
+            ' transaction just after the insert.
+            Cmd.CommandText = "SELECT MAX(IdOp) As Maximo FROM PdaOPMaster WHERE CodPdaOP = " & CVTextoSQL(m_PDACod)
             Try
                 MyReader = Cmd.ExecuteReader()
             Catch ex As SqlException
