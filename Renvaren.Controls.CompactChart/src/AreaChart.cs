@@ -105,7 +105,7 @@ namespace Renvaren.Controls.CompactChart
                 int pos;
                 if (series.IsSecondary)
                 {
-                    validAxis = secondary;
+                    validAxis = secondary ?? primary;
                     pos = secondaryPos;
                 }
                 else

@@ -324,7 +324,8 @@ namespace Renvaren.Controls.CompactChart
         /// <summary>
         /// Binds the value range to pixel edges and must run after the bounds change. With a chart
         /// area Top of 10 and Bottom of 210 and a range of 0..40, a vertical axis gets _Low 210,
-        /// _High 10 and a quotient of -5 pixels per unit.
+        /// _High 10 and a quotient of -5 pixels per unit. A range of a single value, such as one
+        /// category, counts as one unit long.
         /// </summary>
         internal void SetRange(Rectangle chartArea, bool isVertical)
         {
@@ -353,7 +354,7 @@ namespace Renvaren.Controls.CompactChart
                 _High = to;
             }
 
-            _Quotient = (_High - _Low) / (_Maximum - _Minimum);
+            _Quotient = (_High - _Low) / (_Maximum == _Minimum ? 1 : _Maximum - _Minimum);
 
             // Manual and category axes keep their step exactly.
             if (IsCategoryAxis || _Computation != AxisComputation.Automatic)

@@ -108,7 +108,7 @@ namespace Renvaren.Controls.CompactChart
                 if (barCount == 0)
                     continue;
 
-                Axis axis = s.IsSecondary ? secondary : primary;
+                Axis axis = s.IsSecondary ? secondary ?? primary : primary;
                 int cross = axis.GetPosition(axis.CrossingValue);
 
                 Brush b = Utility.GetBrush(s.Color);

@@ -137,6 +137,8 @@ namespace Renvaren.Controls.CompactChart
 
         public static bool operator ==(MarginPadding left, MarginPadding right)
         {
+            if ((object)left == null || (object)right == null)
+                return (object)left == (object)right;
             if (left.Left == right.Left && left.Top == right.Top && left.Right == right.Right && left.Bottom == right.Bottom)
             {
                 return true;

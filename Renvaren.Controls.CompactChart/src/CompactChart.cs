@@ -281,10 +281,10 @@ namespace Renvaren.Controls.CompactChart
 			get {return _BackBufferValid;}
 			set
 			{
-				// Only a change from valid to invalid has any effect. Setting true is ignored
-				// because only OnPaint marks the buffer current, and a buffer that is already
-				// invalid asks for no second repaint.
-				if(_BackBufferValid && (!value))
+				// Setting true is ignored because only OnPaint marks the buffer current. Setting
+				// false asks for a repaint even when the buffer is already invalid, as when an
+				// area too small to draw in left it so.
+				if(!value)
 				{
 					_BackBufferValid = false;
 					Invalidate();
@@ -327,8 +327,10 @@ namespace Renvaren.Controls.CompactChart
  
 		protected override void OnResize(EventArgs e)
 		{
-			// Dropping the buffer here makes the next OnPaint build one at the new size.
+			// Dropping the buffer here makes the next OnPaint build one at the new size, and the
+			// whole control is repainted from it.
 			ClearBackBuffer();
+			Invalidate();
 			base.OnResize(e);
 		}
         #endregion

@@ -219,8 +219,8 @@ namespace Renvaren.Controls.CompactChart
                 bool bigNumber = max > (total / 4.0);
 
                 // Direction is ±2, so quant turns each value into a signed share of a full turn:
-                // values 1 and 3 give π/2 and 3π/2.
-                quant = ((int)Direction * Math.PI) / total;
+                // values 1 and 3 give π/2 and 3π/2. A zero total gives empty slices.
+                quant = total == 0 ? 0 : ((int)Direction * Math.PI) / total;
                 double arc = _StartingRadian;
                 double cumulativeArc = _StartingRadian;
 

@@ -126,7 +126,7 @@ namespace Renvaren.Controls.CompactChart
                     continue;
                 }
 
-                validAxis = (series.IsSecondary) ? secondary : primary;
+                validAxis = (series.IsSecondary) ? secondary ?? primary : primary;
                 color = series.Color;
                 selectedColor = series.SelectedColor;
 

@@ -216,8 +216,8 @@ namespace Renvaren.Controls.CompactChart
 			bool preferredOutside = max > sum / 4;
 			// Radians per unit of value. Its sign and size come from the integer value of
 			// Direction, so the slices together sweep |(int)_Direction|·π radians, and the sign
-			// sets which way the angle runs.
-			double KOEF = (int)_Direction * Math.PI / sum;
+			// sets which way the angle runs. A zero total gives empty slices.
+			double KOEF = sum == 0 ? 0 : (int)_Direction * Math.PI / sum;
 
             _center.Offset(chartArea.X, chartArea.Y);
 

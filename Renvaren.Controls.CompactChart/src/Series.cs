@@ -218,9 +218,9 @@ namespace Renvaren.Controls.CompactChart
             {
                 // Default selected colours count back from the end of the table: VisibleIndex 0
                 // gets entry 47 and 1 gets 46, which keeps them apart from the normal colours of
-                // the first series.
+                // the first series. VisibleIndex 48 wraps back to entry 47.
                 if(_selectedColor == Color.Empty && VisibleIndex > -1)
-                    return GetColor(DefaultColors.Length - VisibleIndex - 1);
+                    return GetColor(DefaultColors.Length - VisibleIndex % DefaultColors.Length - 1);
 
                 return _selectedColor; 
             }

@@ -60,7 +60,7 @@ namespace Renvaren.Controls.CompactChart
                 int n = 0;
                 // Each wrap point is found by growing a substring until it reaches maxWidth, then
                 // stepping back to the nearest whitespace, or forward if there is none. Every wrap
-                // adds one line height.
+                // moves on at least one character and adds one line height.
                 while (sz.Width > maxWidth)
                 {
                     int w = 0;
@@ -82,7 +82,7 @@ namespace Renvaren.Controls.CompactChart
                             if (char.IsWhiteSpace(line[idx])) break;
                         }
                     }
-                    n = idx;
+                    n = Math.Max(idx, n + 1);
                     sz = gr.MeasureString(line.Substring(n), Font);
                     height += (int)sz.Height;
                 }

@@ -244,6 +244,92 @@ namespace CompactChart.Tests
             Assert.Equal(1, painted);
         }
 
+        [Theory]
+        [InlineData(ChartType.Bar)]
+        [InlineData(ChartType.Line)]
+        [InlineData(ChartType.Area)]
+        public void SecondarySeriesAloneDrawOnTheOnlyValueAxis(ChartType kind)
+        {
+            _chart.ChartType = kind;
+            _sales.DisplayType = SeriesDisplay.Secondary;
+            _costs.DisplayType = SeriesDisplay.Secondary;
+            Bitmap bmp = Draw();
+            Assert.True(Count(bmp, SalesColor) > 20);
+            Assert.True(Count(bmp, CostsColor) > 20);
+        }
+
+        [Theory]
+        [InlineData(ChartType.Pie)]
+        [InlineData(ChartType.Doughnut)]
+        public void AllZeroValuesDrawAnEmptyChart(ChartType kind)
+        {
+            foreach (DataRow r in _table.Rows)
+            {
+                r["Sales"] = 0;
+                r["Costs"] = 0;
+            }
+            _chart.ChartType = kind;
+            _chart.ShowLegend = false;
+            Assert.Equal(0, Count(Draw(), SalesColor));
+        }
+
+        [Fact]
+        public void FortyNineSeriesWrapTheirSelectedColours()
+        {
+            for (int i = 0; i < 47; i++)
+                _chart.Series.Add(new SeriesByColumn(Color.Green, "Sales " + i, "Sales"));
+            _chart.ChartType = ChartType.Line;
+            Assert.True(Count(Draw(), Color.Green) > 20);
+        }
+
+        [Fact]
+        public void SingleCategoryAreaChartCrossesItsAxesAtTheCategory()
+        {
+            _chart.Series.Add(new SeriesLabels(Color.Gray, "Jan only", new[] { "Jan" }));
+            _chart.AreaChart.XSeriesName = "Jan only";
+            _chart.ChartType = ChartType.Area;
+            _chart.ShowLegend = false;
+            // The value axis stands on the one category, at the chart area's left edge (margin 16).
+            Assert.True(Count(Draw(), Color.Black, new Rectangle(16, 30, 1, 180)) > 170);
+        }
+
+        [Fact]
+        public void MarginsAndResizeAskForARepaint()
+        {
+            int invalidated = 0;
+            _chart.Margin = new MarginPadding(200); // no room left to draw in
+            Draw();
+            _chart.Invalidated += (s, e) => invalidated++;
+            _chart.Margin = new MarginPadding();
+            Assert.Equal(1, invalidated);
+            Draw();
+            _chart.Width = 300;
+            Assert.Equal(2, invalidated);
+        }
+
+        [Fact]
+        public void MarginPaddingComparesWithNull()
+        {
+            MarginPadding none = null;
+            Assert.False(new MarginPadding() == none);
+            Assert.True(new MarginPadding() != none);
+            Assert.True(none == null);
+        }
+
+        [Fact]
+        public void TooltipWrapsInANarrowChart()
+        {
+            _chart.ChartType = ChartType.Bar;
+            _chart.Series.Remove(_sales);
+            _chart.ShowLegend = false;
+            Point p = FindTop(Draw(), CostsColor);
+            _chart.Width = 24; // one character already fills the tooltip's width
+            var tap = new System.Threading.Thread(() => _chart.Tap(p.X, p.Y)) { IsBackground = true };
+            tap.Start();
+            Assert.True(tap.Join(10000));
+            Assert.Equal("9", _chart.TooltipText);
+        }
+
         [Fact]
         public void GridLinesEndAtTheChartArea()
         {
