@@ -355,7 +355,8 @@ Tentar:
 
             ' Example: a pass inserts up to reference "1234", and then reading fails. The retry
             ' has RefInf = "1234" and Tentativas = 1, so it asks for references after "1234" and
-            ' does not insert that row twice. The single-reference case ignores Tentativas.
+            ' does not insert that row twice. Until a row is inserted, the range still includes
+            ' RefInf. The single-reference case ignores Tentativas.
             If UCase(RefInf) = UCase(RefMax) Then
                 Sql = Sql & " WHERE Refproduto = @RefInf"
             ElseIf Tentativas > 0 Then
@@ -398,8 +399,9 @@ Tentar:
                     If InsOk Then
                         With CmmCe
                             Try
-                                ' Values are turned into text and converted with CInt and CDec.
-                                ' These use the device's current culture for number formats.
+                                ' The id is turned into text and converted with CInt, in the
+                                ' device's current culture. Prices are passed as read, so a NULL
+                                ' stays NULL, and a NULL description or barcode becomes "".
                                 .Parameters(0).Value = CInt("" & Dr.GetValue(Dr.GetOrdinal("IdProduto")))
                             Catch ex As SqlException
                                 Ok = True
@@ -413,37 +415,37 @@ Tentar:
                                 Exit Do
                             End Try
                             Try
-                                .Parameters(2).Value = "" & Dr.GetString(Dr.GetOrdinal("DescProduto"))
+                                .Parameters(2).Value = "" & Dr.GetValue(Dr.GetOrdinal("DescProduto"))
                             Catch ex As SqlException
                                 Ok = True
                                 Exit Do
                             End Try
                             Try
-                                .Parameters(3).Value = "" & Dr.GetString(Dr.GetOrdinal("CodBarraProduto"))
+                                .Parameters(3).Value = "" & Dr.GetValue(Dr.GetOrdinal("CodBarraProduto"))
                             Catch ex As SqlException
                                 Ok = True
                                 Exit Do
                             End Try
                             Try
-                                .Parameters(4).Value = CDec("" & Dr.GetValue(Dr.GetOrdinal("PvpProduto")))
+                                .Parameters(4).Value = Dr.GetValue(Dr.GetOrdinal("PvpProduto"))
                             Catch ex As SqlException
                                 Ok = True
                                 Exit Do
                             End Try
                             Try
-                                .Parameters(5).Value = CDec("" & Dr.GetValue(Dr.GetOrdinal("Pvp1Produto")))
+                                .Parameters(5).Value = Dr.GetValue(Dr.GetOrdinal("Pvp1Produto"))
                             Catch ex As SqlException
                                 Ok = True
                                 Exit Do
                             End Try
                             Try
-                                .Parameters(6).Value = CDec("" & Dr.GetValue(Dr.GetOrdinal("Pvp2Produto")))
+                                .Parameters(6).Value = Dr.GetValue(Dr.GetOrdinal("Pvp2Produto"))
                             Catch ex As SqlException
                                 Ok = True
                                 Exit Do
                             End Try
                             Try
-                                .Parameters(7).Value = CDec("" & Dr.GetValue(Dr.GetOrdinal("Pvp3Produto")))
+                                .Parameters(7).Value = Dr.GetValue(Dr.GetOrdinal("Pvp3Produto"))
                             Catch ex As SqlException
                                 Ok = True
                                 Exit Do
@@ -457,8 +459,9 @@ Tentar:
                             CmmCe.ExecuteNonQuery()
                             RaiseEvent OnCopia()
                             ' Moving RefInf to the last inserted reference is what makes a retry
-                            ' pass resume after that row.
+                            ' pass resume after that row, through the strict lower bound.
                             RefInf = RefProduto
+                            Tentativas = 1
                         Catch ex As SqlServerCe.SqlCeException
                             ' Yes skips this row and keeps reading. No ends the pass and makes the
                             ' group result False.
@@ -486,9 +489,6 @@ Tentar:
             Else
                 ConnCE.Close()
                 Ok = MsgBox("Falha na Ligação. Voltar a Tentar", MsgBoxStyle.YesNo, "INVENTARIO") = MsgBoxResult.Yes
-                ' From now on, the range query uses a strict lower bound so it continues after the
-                ' last copied reference.
-                Tentativas = 1
                 RaiseEvent OnRefrescar()
             End If
         Loop

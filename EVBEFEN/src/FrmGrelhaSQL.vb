@@ -86,10 +86,10 @@ Public Class FrmGrelhaSQL
     ''' </summary>
     Private Sub GoMenuSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GoMenuSave.Click
         m_Grelha.AplicarConfiguracoes(SmartGrid1, UpDnColFx.Value, UpDnHd.Value, UpDnLin.Value, UpDnLt.Value, ChkCabLin.Checked, ChkSel.Checked, Button3.BackColor, Button3.ForeColor, Button5.BackColor, Button5.ForeColor, Button7.BackColor, Button7.ForeColor, Button9.BackColor, Button9.ForeColor)
-        ExitForm(True)
+        ExitForm(False)
     End Sub
     Private Sub goMenuCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles goMenuCancel.Click
-        ExitForm(False)
+        ExitForm(True)
     End Sub
     Private Sub ExitForm(ByVal Cancel As Boolean)
         If Cancel Then
@@ -220,10 +220,10 @@ Public Class FrmGrelhaSQL
         Else
             ColorCtrlEdit = Button9 : ColorCtrlRef2 = Button10
         End If
-        ' Only Button8 gives ColorCtrlRef a different target, so a text colour picked from Button8
-        ' is also written to Button5, and from there it is saved.
+        ' A text colour picked from Button8 goes to Button7 too, the wide button of its own pair,
+        ' from which it is saved.
         If B Is Button8 Then
-            ColorCtrlRef = Button5
+            ColorCtrlRef = Button7
         Else
             ColorCtrlRef = ColorCtrlEdit
         End If

@@ -64,7 +64,20 @@ Public Class GrelhaTests
         frm.CbFields.Text = "PvpProduto"
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm.CbFields, {New KeyEventArgs(Keys.Enter)})
         Assert.False(frm.CbFields.Visible)
+        ' A text colour for the alternate rows stays with their pair, off the data rows' colours.
+        Dim letraDados As Color = frm.Button5.ForeColor
+        Using ecr As New Ecra()
+            ecr.Quando(Of frmColor)(Sub(c)
+                                        c.Cor = Color.Red
+                                        c.DialogResult = DialogResult.OK
+                                    End Sub)
+            frm.TabControl1.SelectedTab = frm.tp3
+            frm.Button8.PerformClick()
+        End Using
+        Assert.Equal(letraDados, frm.Button5.ForeColor)
+        Assert.Equal(Color.Red, frm.Button7.ForeColor)
         frm.GoMenuSave.PerformClick()
+        Assert.Equal(DialogResult.OK, frm.DialogResult)
 
         Assert.Equal("PvpProduto", m_Grid.Columns(0).DataMember)
         Assert.Equal("MOEDA", m_Grid.Columns(0).Style)

@@ -90,6 +90,7 @@ Public Class InventarioTests
                 bd.Executar("INSERT INTO Produto (IdProduto, RefProduto, DescProduto, CodBarraProduto, PvpProduto, Pvp1Produto, Pvp2Produto, Pvp3Produto) " &
                             "VALUES (@p0, @p1, 'Artigo', @p1, @p2, @p2, @p2, 0)", p)
             Next
+            bd.Executar("INSERT INTO Produto (IdProduto, RefProduto) VALUES (14, 'N1')") ' no description, barcode or prices
             UsarFicheiro()
             ' What the server licence holds once frmMain has opened it.
             Dim lic As New clsComandoInv(bd.ConnectionString) With {.AppEmpresa = "Loja Teste", .AppEmpNCtr = "500100200", .AppNumSerie = "S-1"}
@@ -105,8 +106,9 @@ Public Class InventarioTests
             Assert.Equal({"1|01|Loja", "2|02|Cave"}, LerLocal("SELECT IdArmazem, CodArmazem, DescArmazem FROM Armazem ORDER BY IdArmazem"))
             Assert.Equal({"7|ANA|Ana|N1|pw|c"}, LerLocal("SELECT IdUsr, CodUsr, NomeUsr, NivelUsr, PwdUsr, CtrlUsr FROM Users"))
             Assert.Equal({"5|INV1|Anual"}, LerLocal("SELECT IdInv, CodInv, DescInv FROM InvMaster"))
-            Assert.Equal({"11|HX2|2.25|0", "12|Mola|3|0", "13|zzzz|4|0"},
+            Assert.Equal({"11|HX2|2.25|0", "12|Mola|3|0", "13|zzzz|4|0", "14|N1||0"},
                          LerLocal("SELECT IdProduto, RefProduto, PvpProduto, NewProduto FROM Produto ORDER BY IdProduto"))
+            Assert.Equal({"|"}, LerLocal("SELECT DescProduto, CodBarraProduto FROM Produto WHERE IdProduto = 14"))
             Assert.Equal({"1|Loja Teste|500100200|S-1"}, LerLocal("SELECT * FROM Config"))
             Assert.Equal(0, Local("UPDATE InvDetail SET ExportInv = ExportInv"))
         End Using
