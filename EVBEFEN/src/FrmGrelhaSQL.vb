@@ -220,13 +220,8 @@ Public Class FrmGrelhaSQL
         Else
             ColorCtrlEdit = Button9 : ColorCtrlRef2 = Button10
         End If
-        ' A text colour picked from Button8 goes to Button7 too, the wide button of its own pair,
-        ' from which it is saved.
-        If B Is Button8 Then
-            ColorCtrlRef = Button7
-        Else
-            ColorCtrlRef = ColorCtrlEdit
-        End If
+        ' Every pair's colour also goes to its wide button, from which it is saved.
+        ColorCtrlRef = ColorCtrlEdit
         ' For example, clicking Button4 gives edit Button3 and ref2 Button4, so the dialog opens
         ' with Button4's ForeColor and on OK sets ForeColor on Button3 and Button4.
         If B Is ColorCtrlEdit Then
